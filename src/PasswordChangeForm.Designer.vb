@@ -1,0 +1,299 @@
+Partial Class PasswordChangeForm
+    Inherits System.Windows.Forms.Form
+#Region " Windows 窗體設計工具產生的程式碼 "
+
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Windows 窗體設計工具所需的
+    Private components As System.ComponentModel.IContainer
+
+    '注意: 以下為 Windows 窗體設計工具所需的程序
+    '可以使用 Windows 窗體設計工具修改它。
+    '請不要使用程式碼編輯器進行修改。
+    Friend WithEvents status As System.Windows.Forms.Label
+    Friend WithEvents down_butt As System.Windows.Forms.Button
+    Friend WithEvents up_butt As System.Windows.Forms.Button
+    Friend WithEvents exit_butt As System.Windows.Forms.Button
+    Friend WithEvents del_butt As System.Windows.Forms.Button
+    Friend WithEvents save_butt As System.Windows.Forms.Button
+    Friend WithEvents new_butt As System.Windows.Forms.Button
+    Friend WithEvents Label80 As System.Windows.Forms.Label
+    Friend WithEvents Label81 As System.Windows.Forms.Label
+    Friend WithEvents TextBox0 As System.Windows.Forms.TextBox
+    Friend WithEvents Label0 As System.Windows.Forms.Label
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents ComboBox0 As System.Windows.Forms.ComboBox
+    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.TextBox1 = New System.Windows.Forms.TextBox
+        Me.TextBox0 = New System.Windows.Forms.TextBox
+        Me.Label1 = New System.Windows.Forms.Label
+        Me.Label0 = New System.Windows.Forms.Label
+        Me.status = New System.Windows.Forms.Label
+        Me.down_butt = New System.Windows.Forms.Button
+        Me.up_butt = New System.Windows.Forms.Button
+        Me.exit_butt = New System.Windows.Forms.Button
+        Me.del_butt = New System.Windows.Forms.Button
+        Me.save_butt = New System.Windows.Forms.Button
+        Me.new_butt = New System.Windows.Forms.Button
+        Me.Label80 = New System.Windows.Forms.Label
+        Me.Label81 = New System.Windows.Forms.Label
+        Me.ComboBox0 = New System.Windows.Forms.ComboBox
+        Me.TextBox2 = New System.Windows.Forms.TextBox
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.TextBox3 = New System.Windows.Forms.TextBox
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.TextBox4 = New System.Windows.Forms.TextBox
+        Me.Label4 = New System.Windows.Forms.Label
+        Me.SuspendLayout()
+        '
+        'TextBox1
+        '
+        Me.TextBox1.Font = New System.Drawing.Font("MingLiU", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.TextBox1.ImeMode = System.Windows.Forms.ImeMode.NoControl
+        Me.TextBox1.Location = New System.Drawing.Point(118, 82)
+        Me.TextBox1.MaxLength = 40
+        Me.TextBox1.Name = "TextBox1"
+        Me.TextBox1.Size = New System.Drawing.Size(331, 27)
+        Me.TextBox1.TabIndex = 3
+        Me.TextBox1.Tag = ""
+        Me.TextBox1.Text = "12345678901234567890123456789012345678901234567890"
+        '
+        'TextBox0
+        '
+        Me.TextBox0.BackColor = System.Drawing.Color.White
+        Me.TextBox0.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.TextBox0.Font = New System.Drawing.Font("MingLiU", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.TextBox0.ImeMode = System.Windows.Forms.ImeMode.Off
+        Me.TextBox0.Location = New System.Drawing.Point(118, 35)
+        Me.TextBox0.MaxLength = 20
+        Me.TextBox0.Name = "TextBox0"
+        Me.TextBox0.Size = New System.Drawing.Size(171, 27)
+        Me.TextBox0.TabIndex = 1
+        Me.TextBox0.Tag = ""
+        Me.TextBox0.Text = "12345678901234567890"
+        '
+        'Label1
+        '
+        Me.Label1.Font = New System.Drawing.Font("MingLiU", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.Label1.Location = New System.Drawing.Point(0, 84)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(112, 16)
+        Me.Label1.TabIndex = 7
+        Me.Label1.Text = "使用者編號 :"
+        '
+        'Label0
+        '
+        Me.Label0.Font = New System.Drawing.Font("MingLiU", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.Label0.Location = New System.Drawing.Point(0, 37)
+        Me.Label0.Name = "Label0"
+        Me.Label0.Size = New System.Drawing.Size(112, 16)
+        Me.Label0.TabIndex = 4
+        Me.Label0.Text = "使用者編號 : "
+        '
+        'status
+        '
+        Me.status.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.status.Font = New System.Drawing.Font("MingLiU", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.status.Location = New System.Drawing.Point(17, 608)
+        Me.status.Name = "status"
+        Me.status.Size = New System.Drawing.Size(552, 26)
+        Me.status.TabIndex = 31
+        Me.status.Text = "status"
+        Me.status.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'down_butt
+        '
+        Me.down_butt.Font = New System.Drawing.Font("MingLiU", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.down_butt.Location = New System.Drawing.Point(715, 573)
+        Me.down_butt.Name = "down_butt"
+        Me.down_butt.Size = New System.Drawing.Size(96, 36)
+        Me.down_butt.TabIndex = 56
+        Me.down_butt.Text = "&0 下一個"
+        '
+        'up_butt
+        '
+        Me.up_butt.Font = New System.Drawing.Font("MingLiU", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.up_butt.Location = New System.Drawing.Point(715, 531)
+        Me.up_butt.Name = "up_butt"
+        Me.up_butt.Size = New System.Drawing.Size(96, 36)
+        Me.up_butt.TabIndex = 55
+        Me.up_butt.Text = "&9 上一個"
+        '
+        'exit_butt
+        '
+        Me.exit_butt.Font = New System.Drawing.Font("MingLiU", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.exit_butt.Location = New System.Drawing.Point(376, 551)
+        Me.exit_butt.Name = "exit_butt"
+        Me.exit_butt.Size = New System.Drawing.Size(85, 36)
+        Me.exit_butt.TabIndex = 53
+        Me.exit_butt.Text = "&x 離開"
+        '
+        'del_butt
+        '
+        Me.del_butt.Font = New System.Drawing.Font("MingLiU", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.del_butt.Location = New System.Drawing.Point(277, 551)
+        Me.del_butt.Name = "del_butt"
+        Me.del_butt.Size = New System.Drawing.Size(85, 36)
+        Me.del_butt.TabIndex = 52
+        Me.del_butt.Text = "&d 刪除"
+        '
+        'save_butt
+        '
+        Me.save_butt.Font = New System.Drawing.Font("MingLiU", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.save_butt.Location = New System.Drawing.Point(178, 551)
+        Me.save_butt.Name = "save_butt"
+        Me.save_butt.Size = New System.Drawing.Size(85, 36)
+        Me.save_butt.TabIndex = 51
+        Me.save_butt.Text = "&s 儲存"
+        '
+        'new_butt
+        '
+        Me.new_butt.Font = New System.Drawing.Font("MingLiU", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.new_butt.Location = New System.Drawing.Point(64, 551)
+        Me.new_butt.Name = "new_butt"
+        Me.new_butt.Size = New System.Drawing.Size(85, 36)
+        Me.new_butt.TabIndex = 54
+        Me.new_butt.Text = "&n 新增"
+        '
+        'Label80
+        '
+        Me.Label80.Font = New System.Drawing.Font("MingLiU", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.Label80.Location = New System.Drawing.Point(442, 17)
+        Me.Label80.Name = "Label80"
+        Me.Label80.Size = New System.Drawing.Size(204, 16)
+        Me.Label80.TabIndex = 74
+        Me.Label80.Text = "更改日期:1234567890123456789012"
+        '
+        'Label81
+        '
+        Me.Label81.Font = New System.Drawing.Font("MingLiU", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.Label81.Location = New System.Drawing.Point(442, 39)
+        Me.Label81.Name = "Label81"
+        Me.Label81.Size = New System.Drawing.Size(204, 16)
+        Me.Label81.TabIndex = 73
+        Me.Label81.Text = "更改者:12345678901234567890"
+        '
+        'ComboBox0
+        '
+        Me.ComboBox0.BackColor = System.Drawing.Color.Azure
+        Me.ComboBox0.Font = New System.Drawing.Font("MingLiU", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.ComboBox0.Location = New System.Drawing.Point(118, 35)
+        Me.ComboBox0.Name = "ComboBox0"
+        Me.ComboBox0.Size = New System.Drawing.Size(454, 23)
+        Me.ComboBox0.TabIndex = 2
+        Me.ComboBox0.Text = "ComboBox0"
+        Me.ComboBox0.Visible = False
+        '
+        'TextBox2
+        '
+        Me.TextBox2.Font = New System.Drawing.Font("MingLiU", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.TextBox2.ImeMode = System.Windows.Forms.ImeMode.NoControl
+        Me.TextBox2.Location = New System.Drawing.Point(118, 133)
+        Me.TextBox2.MaxLength = 20
+        Me.TextBox2.Name = "TextBox2"
+        Me.TextBox2.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
+        Me.TextBox2.Size = New System.Drawing.Size(175, 27)
+        Me.TextBox2.TabIndex = 4
+        Me.TextBox2.Tag = ""
+        Me.TextBox2.Text = "12345678901234567890123456789012345678901234567890"
+        '
+        'Label2
+        '
+        Me.Label2.Font = New System.Drawing.Font("MingLiU", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.Label2.Location = New System.Drawing.Point(0, 135)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(112, 16)
+        Me.Label2.TabIndex = 76
+        Me.Label2.Text = "使用者編號 :"
+        '
+        'TextBox3
+        '
+        Me.TextBox3.Font = New System.Drawing.Font("MingLiU", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.TextBox3.ImeMode = System.Windows.Forms.ImeMode.NoControl
+        Me.TextBox3.Location = New System.Drawing.Point(118, 182)
+        Me.TextBox3.MaxLength = 20
+        Me.TextBox3.Name = "TextBox3"
+        Me.TextBox3.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
+        Me.TextBox3.Size = New System.Drawing.Size(175, 27)
+        Me.TextBox3.TabIndex = 5
+        Me.TextBox3.Tag = ""
+        Me.TextBox3.Text = "12345678901234567890123456789012345678901234567890"
+        '
+        'Label3
+        '
+        Me.Label3.Font = New System.Drawing.Font("MingLiU", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.Label3.Location = New System.Drawing.Point(0, 184)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(112, 16)
+        Me.Label3.TabIndex = 78
+        Me.Label3.Text = "使用者編號 :"
+        '
+        'TextBox4
+        '
+        Me.TextBox4.Font = New System.Drawing.Font("MingLiU", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.TextBox4.ImeMode = System.Windows.Forms.ImeMode.NoControl
+        Me.TextBox4.Location = New System.Drawing.Point(118, 223)
+        Me.TextBox4.MaxLength = 20
+        Me.TextBox4.Name = "TextBox4"
+        Me.TextBox4.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
+        Me.TextBox4.Size = New System.Drawing.Size(175, 27)
+        Me.TextBox4.TabIndex = 6
+        Me.TextBox4.Tag = ""
+        Me.TextBox4.Text = "12345678901234567890123456789012345678901234567890"
+        '
+        'Label4
+        '
+        Me.Label4.Font = New System.Drawing.Font("MingLiU", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(136, Byte))
+        Me.Label4.Location = New System.Drawing.Point(0, 225)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(112, 16)
+        Me.Label4.TabIndex = 80
+        Me.Label4.Text = "使用者編號 :"
+        '
+        'PasswordChangeForm
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(7, 13)
+        Me.ClientSize = New System.Drawing.Size(827, 642)
+        Me.Controls.Add(Me.TextBox4)
+        Me.Controls.Add(Me.TextBox3)
+        Me.Controls.Add(Me.TextBox2)
+        Me.Controls.Add(Me.TextBox1)
+        Me.Controls.Add(Me.TextBox0)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.Label80)
+        Me.Controls.Add(Me.Label81)
+        Me.Controls.Add(Me.down_butt)
+        Me.Controls.Add(Me.up_butt)
+        Me.Controls.Add(Me.exit_butt)
+        Me.Controls.Add(Me.del_butt)
+        Me.Controls.Add(Me.save_butt)
+        Me.Controls.Add(Me.new_butt)
+        Me.Controls.Add(Me.status)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.Label0)
+        Me.Controls.Add(Me.ComboBox0)
+        Me.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Name = "PasswordChangeForm"
+        Me.Text = "使用者更改密碼"
+        Me.ResumeLayout(False)
+
+    End Sub
+
+#End Region
+End Class

@@ -1,0 +1,76 @@
+Imports MySql.Data.MySqlClient
+
+Module ProgramRoutines
+
+    Public cofeature As String
+    Public isTrail As Boolean
+    Public isHostServer As Boolean
+    Public isHoldInv As Boolean
+    Public isDeposit As Boolean
+
+    Public Function CheckBarCode(ByRef PrdKeyCode As String, ByRef PrdKeyQty As Integer) As Boolean
+        ' Check bar code input
+        Dim tran1 As New System.Data.DataTable
+        Dim Query1 As String
+        Dim rowmax3 As Integer
+        Dim errno1 As Integer
+
+        errno1 = 0
+        If PrdKeyCode = "" Then
+            Return False
+        End If
+        CheckBarCode = False
+        PrdKeyCode = UCase(PrdKeyCode)
+        PrdKeyQty = 0
+
+        tran1.Clear()
+        Query1 = "SELECT * FROM prd_key where prd_key = '" & PrdKeyCode.Replace("\", "\\").Replace("'", "''") & "' order by prd_key "
+        Call opensqldbase(Query1, tran1, errno1)
+
+        rowmax3 = tran1.Rows.Count - 1
+        If tran1.Rows.Count = 1 Then
+            PrdKeyCode = UCase(tran1.Rows(0).Item(1))
+            PrdKeyQty = CInt(tran1.Rows(0).Item(4))
+            CheckBarCode = True
+
+        Else
+
+        End If
+
+    End Function
+
+    Public Sub checkfeature1()
+        ' setup default
+        isTrail = False
+        isHostServer = False
+        isHoldInv = False
+        isDeposit = False
+
+        For ii As Integer = 0 To cofeature.Length - 1
+            If cofeature.Substring(ii, 1) = "1" And ii = 0 Then
+                isTrail = True
+            End If
+            If cofeature.Substring(ii, 1) = "1" And ii = 1 Then
+                isHostServer = True
+            End If
+            If cofeature.Substring(ii, 1) = "1" And ii = 2 Then
+                isHoldInv = True
+            End If
+            If cofeature.Substring(ii, 1) = "1" And ii = 3 Then
+                isDeposit = True
+            End If
+        Next
+    End Sub
+
+    Public Sub checkfeature2()
+        ' setup default
+        isTrail = False
+
+        For ii As Integer = 0 To cofeature.Length - 1
+            If cofeature.Substring(ii, 1) = "1" And ii = 0 Then
+                isTrail = True
+            End If
+        Next
+    End Sub
+
+End Module
