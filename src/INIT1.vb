@@ -1787,10 +1787,10 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         ' fq1 stays True, and the index is then created, unless some SHOW INDEX
-                        ' row holds the text Primary_key in its ninth column. dbopenrst here is
+                        ' row holds the text Primary_key in its third column (Key_name). dbopenrst here is
                         ' the row count of SHOW INDEX.
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -1810,7 +1810,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -1827,7 +1827,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -1844,7 +1844,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -1861,7 +1861,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -1878,7 +1878,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -1896,7 +1896,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -1913,7 +1913,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -1931,7 +1931,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -1948,7 +1948,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -1966,7 +1966,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -1983,7 +1983,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2001,7 +2001,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2020,7 +2020,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2037,7 +2037,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2056,7 +2056,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2074,7 +2074,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2093,7 +2093,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2112,7 +2112,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2131,7 +2131,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2149,7 +2149,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2166,7 +2166,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2184,7 +2184,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2201,7 +2201,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2219,7 +2219,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2238,7 +2238,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2258,7 +2258,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2278,7 +2278,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2296,7 +2296,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2314,7 +2314,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2332,7 +2332,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2350,7 +2350,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2368,7 +2368,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2385,7 +2385,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2406,7 +2406,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2426,7 +2426,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2443,7 +2443,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
@@ -2461,7 +2461,7 @@ Module Init1
                         FieldName = "Primary_key"
                         fq1 = True
                         For fq2 = 0 To dbopenrst - 1
-                            If DataTable3.Rows(fq2)(8) = FieldName Then
+                            If DataTable3.Rows(fq2)(2) = FieldName Then
                                 fq1 = False
                             End If
                         Next fq2
