@@ -71,10 +71,10 @@ fi
 
 [ -f data/guser.dat ] || sqlite3 data/guser.dat < data/guser.sql
 
-export LANG=zh_TW.UTF-8 MONO_IOMAP=all
+export LANG=zh_TW.UTF-8 MONO_IOMAP=all DOTNET_CLI_UI_LANGUAGE=en
 dotnet build src/PointOfSale.vbproj -nologo -v q
 
 case "$1" in
-    test) dotnet test tests/PointOfSale.Tests/PointOfSale.Tests.vbproj -nologo ;;
+    test) dotnet test tests/PointOfSale.Tests/PointOfSale.Tests.vbproj -nologo -- RunConfiguration.TestSessionTimeout=3600000 ;;
     run) exec mono src/bin/Debug/net48/PointOfSale.exe ;;
 esac

@@ -57,6 +57,7 @@ Public Class passwd1
                         passwdok1 = True
                         pgmexist = True
                         pass2param(11) = TextBox1.Text
+                        userstatus = TextBox1.Text
                         passwdpgmdefault.Show()
                         Me.Close()
                         Exit Sub
