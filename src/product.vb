@@ -22,10 +22,11 @@ Partial Public Class product
 
     Dim tableno1 As Integer
     Dim tableno1FldNo() As Integer
+    Dim tableno1DispfldMax As Integer
 
     'load selrow1 db
     Private selsqlstr1 As String
-    Private seldt1 As DataTable
+    Private seldt1 As New DataTable
     Private seldbopenrst1 As Integer
     ''' <summary>
     ''' Holds Rows.Count - 1, so it is -1 for an empty table and the For loops over seldt1 then do
@@ -35,13 +36,13 @@ Partial Public Class product
 
     'load selrow3 db
     Private selsqlstr3 As String
-    Private seldt3 As DataTable
+    Private seldt3 As New DataTable
     Private seldbopenrst3 As Integer
     Private selmaxrow3 As Integer
 
     'load selrow4 db
     Private selsqlstr4 As String
-    Private seldt4 As DataTable
+    Private seldt4 As New DataTable
     Private seldbopenrst4 As Integer
     Private selmaxrow4 As Integer
 
@@ -54,7 +55,190 @@ Partial Public Class product
     Friend WithEvents Label3a As System.Windows.Forms.Label
     Friend WithEvents Label4a As System.Windows.Forms.Label
 
-    Private Sub del_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub product_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If testPgmLogicOn Then testPgmLogic = testPgmLogic & "from_load | "
+        tableno1 = 16
+        ' The product, brand and category lists are read before any field is validated against them.
+        selsqlstr1 = "SELECT * FROM product order by prd_code "
+        opensqldbase(selsqlstr1, seldt1, seldbopenrst1)
+        selmaxrow1 = seldt1.Rows.Count - 1
+        selsqlstr3 = "SELECT * FROM brand order by brand_code "
+        opensqldbase(selsqlstr3, seldt3, seldbopenrst3)
+        selmaxrow3 = seldt3.Rows.Count - 1
+        selsqlstr4 = "SELECT * FROM category order by category_code "
+        opensqldbase(selsqlstr4, seldt4, seldbopenrst4)
+        selmaxrow4 = seldt4.Rows.Count - 1
+        form_init()
+        Dim i As Integer
+        If enquiry Then
+            For i = 1 To tableno1DispfldMax
+                textbox(i).ReadOnly = True
+            Next
+        End If
+        new_rec()
+        rowIndex = -1
+    End Sub
+
+    Private Sub product_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        If testPgmLogicOn Then testPgmLogic = testPgmLogic & "from_close | "
+        If mainmenu = 2 Then
+            Dim MainForm As New mainfrm2
+            MainForm.Show()
+        End If
+    End Sub
+
+    Private Sub db_init()
+        If testPgmLogicOn Then testPgmLogic = testPgmLogic & "db_init | "
+        ' Box i shows product column tableno1FldNo(i): code, names, brand, category, unit, prices,
+        ' the four barcodes with their pack quantities, remark and department.
+        tableno1FldNo = New Integer() {0, 3, 4, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 22, 23}
+        tableno1DispfldMax = 18
+        textbox = New TextBox() {TextBox0, TextBox1, TextBox2, TextBox3, TextBox4, TextBox5, TextBox6, TextBox7, TextBox8, TextBox9, _
+            TextBox10, TextBox11, TextBox12, TextBox13, TextBox14, TextBox15, TextBox16, TextBox17, TextBox18}
+        ComboBox = New ComboBox() {ComboBox0, Nothing, Nothing, ComboBox3, ComboBox4}
+    End Sub
+
+    Private Sub form_init()
+        If testPgmLogicOn Then testPgmLogic = testPgmLogic & "from_init | "
+        Me.Text = coname1 & " , " & DbaseName & " - " & Me.Text
+        If enquiry Then
+            Me.Text = Me.Text & "-查詢"
+        End If
+        Me.Text = Me.Text & "  - " & shoptext
+        Me.Location = New System.Drawing.Point(20, 20)
+        db_init()
+    End Sub
+
+    Private Sub new_rec()
+        If testPgmLogicOn Then testPgmLogic = testPgmLogic & "new_rec | "
+        Dim i As Integer
+        For i = 0 To tableno1DispfldMax
+            textleave = False
+            textbox(i).Text = DictItem(tableno1).DfldDefVal(tableno1FldNo(i))
+        Next
+        Label3a.Text = ""
+        Label4a.Text = ""
+    End Sub
+
+    Private Sub read_rec()
+        If testPgmLogicOn Then testPgmLogic = testPgmLogic & "read_rec | "
+        Dim readdt As New DataTable
+        Dim readda As New MySqlDataAdapter("SELECT * FROM product where prd_code = @prd_code ", mysqlconnstring)
+        readda.SelectCommand.Parameters.AddWithValue("@prd_code", textbox(0).Text)
+        readda.Fill(readdt)
+        If readdt.Rows.Count = 0 Then Exit Sub
+        del_butt.Enabled = False
+        textleave = False
+        new_rec()
+        Dim i As Integer
+        For i = 0 To tableno1DispfldMax
+            ' textleave set for boxes after the code lets brand (3) and category (4) be checked
+            ' again by TextBox_TextChanged, which fills Label3a and Label4a.
+            If i <> 0 Then
+                textleave = True
+            End If
+            If IsDBNull(readdt.Rows(0).Item(tableno1FldNo(i))) = False Then
+                If DictItem(tableno1).DfldMask(tableno1FldNo(i)) <> "" Then
+                    textbox(i).Text = Format(readdt.Rows(0).Item(tableno1FldNo(i)), DictItem(tableno1).DfldMask(tableno1FldNo(i)))
+                Else
+                    textbox(i).Text = readdt.Rows(0).Item(tableno1FldNo(i))
+                End If
+            End If
+        Next
+        new_butt.Enabled = True
+        save_butt.Enabled = True
+        del_butt.Enabled = True
+        If enquiry Then
+            new_butt.Enabled = False
+            save_butt.Enabled = False
+            del_butt.Enabled = False
+        End If
+    End Sub
+
+    Private Sub new_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles new_butt.Click
+        If testPgmLogicOn Then testPgmLogic = testPgmLogic & "new_butt_click | "
+        status.Text = ""
+        new_butt.Enabled = False
+        del_butt.Enabled = False
+        save_butt.Enabled = True
+        newflag = True
+        new_rec()
+        rowIndex = -1
+        textbox(0).Focus()
+    End Sub
+
+    Private Sub save_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles save_butt.Click
+        If testPgmLogicOn Then testPgmLogic = testPgmLogic & "save_butt_click | "
+        Dim savedt As New DataTable
+        Dim saveda As New MySqlDataAdapter("SELECT * FROM product where prd_code = @prd_code ", mysqlconnstring)
+        Dim savecb As New MySqlCommandBuilder(saveda)
+        Dim i As Integer
+        If debugon Then
+            On Error GoTo 0
+        Else
+            On Error GoTo L1
+        End If
+        status.Text = ""
+        If Trim(textbox(0).Text) = "" Then
+            MsgBox("產品編號: " & textbox(0).Text & " 不可儲存")
+            GoTo L0
+        End If
+        saveda.SelectCommand.Parameters.AddWithValue("@prd_code", textbox(0).Text)
+        saveda.Fill(savedt)
+        tempdate = todate1
+        temptime = Now()
+        FormatTime(temptime)
+        If newflag Then
+            savedt.Clear()
+            savedt.Rows.Add(savedt.NewRow())
+        End If
+        savedt.Rows(0).Item(0) = textbox(0).Text
+        savedt.Rows(0).Item(1) = tempdate & ", " & temptime
+        savedt.Rows(0).Item(2) = userstatus
+        For i = 1 To tableno1DispfldMax
+            If DictItem(tableno1).DfldType1(tableno1FldNo(i)) = "t" Then
+                savedt.Rows(0).Item(tableno1FldNo(i)) = textbox(i).Text
+            ElseIf textbox(i).Text <> "" Then
+                savedt.Rows(0).Item(tableno1FldNo(i)) = textbox(i).Text
+            Else
+                savedt.Rows(0).Item(tableno1FldNo(i)) = 0
+            End If
+        Next
+        saveda.Update(savedt)
+
+        ' prd_key holds one row per barcode: the product's rows are replaced by the barcodes
+        ' (9, 11, 13, 15) now given, each with its pack quantity (10, 12, 14, 16).
+        Dim keyconn As New MySqlConnection(mysqlconnstring)
+        Dim keycmd As New MySqlCommand("DELETE FROM prd_key where prd_code = @prd_code ", keyconn)
+        keycmd.Parameters.AddWithValue("@prd_code", textbox(0).Text)
+        keyconn.Open()
+        keycmd.ExecuteNonQuery()
+        For i = 9 To 15 Step 2
+            If Trim(textbox(i).Text) <> "" Then
+                keycmd = New MySqlCommand("INSERT INTO prd_key (prd_key, prd_code, ludate, status, bar_pk) VALUES (@prd_key, @prd_code, @ludate, @status, @bar_pk)", keyconn)
+                keycmd.Parameters.AddWithValue("@prd_key", Trim(textbox(i).Text))
+                keycmd.Parameters.AddWithValue("@prd_code", textbox(0).Text)
+                keycmd.Parameters.AddWithValue("@ludate", savedt.Rows(0).Item(1))
+                keycmd.Parameters.AddWithValue("@status", userstatus)
+                keycmd.Parameters.AddWithValue("@bar_pk", Val(textbox(i + 1).Text))
+                keycmd.ExecuteNonQuery()
+            End If
+        Next
+        keyconn.Close()
+        If newflag Then
+            opensqldbase(selsqlstr1, seldt1, seldbopenrst1)
+            selmaxrow1 = seldt1.Rows.Count - 1
+        End If
+        status.Text = "產品編號: " & textbox(0).Text & " 已經儲存"
+L0:     new_butt.Enabled = True
+        newflag = False
+        Exit Sub
+L1:     writeerrlog(Me.Name, Err.Number & " " & Err.Description & " " & textbox(0).Text & "-save-")
+        MsgBox(Err.Number & " " & Err.Description & " " & textbox(0).Text & "-")
+        Resume L0
+    End Sub
+
+    Private Sub del_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles del_butt.Click
         If testPgmLogicOn Then testPgmLogic = testPgmLogic & "del_butt_click | "
         Beep()
         Beep()
@@ -75,7 +259,7 @@ Partial Public Class product
         Dim deladpt1, deladpt2, deladpt3, deladpt4, deladpt5 As MySqlDataAdapter
         Dim delconn1, delconn2, delconn3, delconn4, delconn5 As MySqlConnection
         Dim sqlstr2, sqlstr3, sqlstr4, sqlstr5 As String
-        Dim updrstr As String
+        Dim updrstr As String = textbox(0).Text
 
         status.Text = ""
         '   delete
@@ -138,12 +322,12 @@ Partial Public Class product
         End If
     End Sub
 
-    Private Sub exit_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub exit_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles exit_butt.Click
         If testPgmLogicOn Then testPgmLogic = testPgmLogic & "exit_butt_click | "
         Me.Close()
     End Sub
 
-    Private Sub up_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub up_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles up_butt.Click
         If testPgmLogicOn Then testPgmLogic = testPgmLogic & "up_butt_clock | "
         ' Guards the Rows(rowIndex) read below when the table is empty.
         If seldt1.Rows.Count = 0 Then Exit Sub
@@ -166,7 +350,7 @@ Partial Public Class product
         textbox(0).Focus()
     End Sub
 
-    Private Sub down_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub down_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles down_butt.Click
         If testPgmLogicOn Then testPgmLogic = testPgmLogic & "down_butt_click | "
         If seldt1.Rows.Count = 0 Then Exit Sub
         If rowIndex < 0 Then
