@@ -94,7 +94,7 @@ Partial Public Class BackupRestoreForm
         Me.Cursor = Cursors.Default
 
         ' If no dump file is found, the status stays blank because it was cleared above.
-        If Dir(BackupPath & "posbackup" & backupdate & ".sql ") <> "" Then
+        If Dir(BackupPath & "posbackup" & backupdate & ".sql") <> "" Then
             status.Text = "Backup 已經完成 !!!"
         End If
     End Sub
