@@ -1,7 +1,8 @@
 -- guser.dat: users, program rights and the menu's programs (dictmain's DictItem 48, 49, 50).
 -- setup.sh makes guser.dat from this file when it is missing.
 CREATE TABLE guser (user_code TEXT NOT NULL PRIMARY KEY, ludate DATETIME, status TEXT, user_name TEXT, user_passwd TEXT, grade TEXT);
-CREATE TABLE pgmaccess (user_code TEXT NOT NULL, ludate DATETIME, status TEXT, pgmid TEXT NOT NULL, remark TEXT, PRIMARY KEY (user_code, pgmid));
+-- Program ids compare without case, as text does in Jet: the rights screen writes them in upper case.
+CREATE TABLE pgmaccess (user_code TEXT NOT NULL, ludate DATETIME, status TEXT, pgmid TEXT NOT NULL COLLATE NOCASE, remark TEXT, PRIMARY KEY (user_code, pgmid));
 CREATE TABLE pgmid (pgmid TEXT NOT NULL PRIMARY KEY, ludate DATETIME, status TEXT, pgm_name TEXT, remark TEXT, grade TEXT, menuid TEXT NOT NULL, co_code TEXT NOT NULL);
 
 INSERT INTO guser VALUES ('ADMIN', '2026-12-15 00:00:00', 'setup', '系統管理員', '1234', '9');

@@ -434,10 +434,11 @@ Public Class ProgramSettingsForm
                     ' Uppercased here as well, so a lowercase y still counts as Y.
                     If StrConv(myGridTable.Rows(row6).Item(4), VbStrConv.Uppercase) = "Y" Then
                         For ii = 0 To datatable1.Rows.Count - 1
-                            ' Matched on column 0 of the stored table against the pgmid grid
-                            ' column. Example: a grid row with pgmid "SM002" and grade "y" sets
-                            ' column 5 of the stored row whose column 0 is "SM002" to "1".
-                            If datatable1.Rows(ii).Item(0) = myGridTable.Rows(row6).Item(1) Then
+                            ' Matched on column 0 of the stored table, in upper case as the grid
+                            ' holds it, against the pgmid grid column. Example: a grid row with
+                            ' pgmid "SM002" and grade "y" sets column 5 of the stored row whose
+                            ' column 0 is "sm002" to "1".
+                            If UCase(datatable1.Rows(ii).Item(0)) = myGridTable.Rows(row6).Item(1) Then
                                 datatable1.Rows(ii).Item(5) = "1"
                             End If
                         Next
