@@ -50,6 +50,10 @@ Public Class mainfrm2
             Case "ms004" : pgmform = New RemarkForm
             Case "dp007" : pgmform = New DailyCloseForm
             Case "dp008" : pgmform = New ReprintDailyReportForm
+            Case "rp001" : pgmform = New ComboBoxForm
+            Case "rp002" : pgmform = New DataEntryForm2
+            Case "or501" : pgmform = New DateRangeFilterForm
+            Case "or504" : pgmform = New DataEntryForm
             Case "sm001" : pgmform = New UserDataForm
             Case "sm002" : pgmform = New ProgramSettingsForm
             Case "sm003" : pgmform = New UserProgramSettingsForm
