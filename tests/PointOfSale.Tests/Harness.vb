@@ -97,6 +97,8 @@ Public Module Ui
                 mainmenu = 0
                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                     f.Close()
+                    ' A form whose checks keep it open on Close goes all the same.
+                    If Not f.IsDisposed Then f.Dispose()
                 Next
                 mainmenu = 2
             End Sub)
