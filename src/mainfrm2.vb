@@ -48,6 +48,10 @@ Public Class mainfrm2
             Case "ms002" : pgmform = New CategoryForm
             Case "ms003" : pgmform = New VendorForm
             Case "ms004" : pgmform = New RemarkForm
+            Case "dp001" : invnew = True : pgmform = New InvoiceEntryForm
+            Case "dp002" : pgmform = New InvoiceEntryForm
+            Case "dp003" : hinv = True : pgmform = New InvoiceEntryForm
+            Case "dp004" : enquiry = True : pgmform = New InvoiceEntryForm
             Case "dp007" : pgmform = New DailyCloseForm
             Case "dp008" : pgmform = New ReprintDailyReportForm
             Case "sm001" : pgmform = New UserDataForm
