@@ -37,6 +37,8 @@ fi
 mysql -e "CREATE USER IF NOT EXISTS 'pos'@'localhost' IDENTIFIED BY 'pos';
           GRANT ALL PRIVILEGES ON *.* TO 'pos'@'localhost';
           CREATE DATABASE IF NOT EXISTS pos CHARACTER SET utf8mb4;"
+# The payment codes (paymeth), which no screen maintains.
+mysql pos < data/paymeth.sql
 
 # CUPS with a PDF printer named "Pos Preview" (lpadmin refuses the space) as the default.
 if ! grep -q "Pos Preview" /etc/cups/printers.conf 2>/dev/null; then
