@@ -148,6 +148,7 @@ Public Module TestDb
         Directory.CreateDirectory(DataDir & "backup")
         Sh("cp -r '" & RepoDir & "/data/txt' '" & DataDir & "' 2>/dev/null; sqlite3 '" & DataDir & "guser.dat' < '" & RepoDir & "/data/guser.sql'")
         Sh("mysql -upos -ppos -e 'DROP DATABASE IF EXISTS " & Name & "; CREATE DATABASE " & Name & " CHARACTER SET utf8mb4'")
+        Sh("mysql -upos -ppos " & Name & " < '" & RepoDir & "/data/paymeth.sql'")
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Sh("mysql -upos -ppos -e 'DROP DATABASE IF EXISTS " & Name & "'; rm -rf '" & DataDir & "'")
         Dim config As String = GetType(mainfrm2).Assembly.Location & ".config"
         Dim text As String = File.ReadAllText(Path.Combine(RepoDir, "src", "App.config"))
