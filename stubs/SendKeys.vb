@@ -1,0 +1,27 @@
+' Stand-in for SendKeys where Mono's falls short: Mono types "%x" (Alt+x) into the focused control as
+' a plain x, so no access key is pressed (keypress1s sends "%s" for F12, the "&s" of a save button).
+' Here "%x" presses the access key x on the active form after the current event, as Alt+x does on
+' Windows; every other key string goes to Mono's SendKeys as it is. Being in the program's
+' namespace, this class is found before System.Windows.Forms.SendKeys.
+Public Class SendKeys
+
+    Public Shared Sub Send(ByVal text As String)
+        Dim active As Form = Form.ActiveForm
+        If text.Length = 2 AndAlso text.StartsWith("%") AndAlso active IsNot Nothing Then
+            active.BeginInvoke(New MethodInvoker(Sub() PressAccessKey(active, text(1))))
+        Else
+            System.Windows.Forms.SendKeys.Send(text)
+        End If
+    End Sub
+
+    Private Shared Function PressAccessKey(ByVal parent As Control, ByVal key As Char) As Boolean
+        For Each c As Control In parent.Controls
+            If TypeOf c Is IButtonControl AndAlso c.Visible AndAlso c.Enabled AndAlso Control.IsMnemonic(key, c.Text) Then
+                CType(c, IButtonControl).PerformClick()
+                Return True
+            End If
+            If PressAccessKey(c, key) Then Return True
+        Next
+        Return False
+    End Function
+End Class
