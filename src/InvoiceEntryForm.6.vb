@@ -377,6 +377,8 @@ Partial Public Class InvoiceEntryForm
                 ind3 = proposed.IndexOf("+")
                 seli = CInt(proposed.Substring(0, CInt(ind3)))
                 proposed = proposed.Substring(ind3 + 1)
+                e.ProposedValue = proposed
+                cval = e.ProposedValue
             End If
 
             ' CheckBarCode may rewrite the code and return a quantity in barqty. That quantity
