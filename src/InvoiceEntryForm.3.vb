@@ -142,9 +142,6 @@ Partial Public Class InvoiceEntryForm
         ' retrieve from mydatagridTable to datagrid
         For i1 = 0 To mydatagridTable.Rows.Count - 1
             Dim mynewrow As DataRow = myGridTable.NewRow
-            ' Every grid row carries the shop and invoice number in columns 0 and 1.
-            mynewrow(0) = shopno
-            mynewrow(1) = Me.textbox(0).Text
             myGridTable.Rows.Add(mynewrow)
 
             For i = 0 To tableno2DispfldMax
@@ -157,7 +154,7 @@ Partial Public Class InvoiceEntryForm
                     If myfldtype = "t" Then
                         myGridTable.Rows(i1).Item(i) = mydatagridTable.Rows(i1).Item(tableno2FldNo(i))
                     ElseIf myfldtype = "n" OrElse myfldtype = "i" Then
-                        If DictItem(tableno2).DfldMask(tableno2FldNo(i)) <> "" Then
+                        If myfldtype = "n" AndAlso DictItem(tableno2).DfldMask(tableno2FldNo(i)) <> "" Then
                             myGridTable.Rows(i1).Item(i) = Format(mydatagridTable.Rows(i1).Item(tableno2FldNo(i)), DictItem(tableno2).DfldMask(tableno2FldNo(i)))
                         Else
                             myGridTable.Rows(i1).Item(i) = mydatagridTable.Rows(i1).Item(tableno2FldNo(i))

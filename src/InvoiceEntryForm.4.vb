@@ -462,8 +462,8 @@ doneupdate:
                             End If
 
                             '20060130 add for spec
-                            detailfile1.Rows(thisrow).Item(17) = myGridTable.Rows(thisrow).Item(9)
-                            detailfile1.Rows(thisrow).Item(18) = myGridTable.Rows(thisrow).Item(10)
+                            detailfile1.Rows(thisrow).Item(17) = myGridTable.Rows(i).Item(9)
+                            detailfile1.Rows(thisrow).Item(18) = myGridTable.Rows(i).Item(10)
                             '20070308
                             detailfile1.Rows(thisrow).Item(19) = 0
                             detailfile1.Rows(thisrow).Item(20) = 0
