@@ -252,6 +252,7 @@ Partial Class InvoiceEntryForm
         Me.TextBox6.Name = "TextBox6"
         Me.TextBox6.Size = New System.Drawing.Size(120, 27)
         Me.TextBox6.TabIndex = 52
+        Me.TextBox6.CausesValidation = False
         Me.TextBox6.Enabled = False
         Me.TextBox6.TabStop = False
         Me.TextBox6.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
