@@ -473,6 +473,22 @@ Partial Public Class InvoiceEntryForm
 
         End If
 
+        ' A changed unit price (5) or discount % (6) needs the supervisor's password (passwd2);
+        ' without it the old value is put back.
+        If (ccol = 5 Or ccol = 6) And Val(e.ProposedValue & "") <> Val(lastval & "") Then
+            pass2param(2) = IIf(ccol = 5, "5", "4")
+            pass2param(3) = e.Row(1) & ""
+            pass2param(4) = e.Row(2) & ""
+            pass2param(5) = lastval & ""
+            pass2param(6) = e.ProposedValue & ""
+            passwdok2 = False
+            Dim passform As New passwd2
+            passform.ShowDialog()
+            If passwdok2 = False Then
+                e.ProposedValue = lastval       'revert back
+                lastvalerr = True
+            End If
+        End If
 
         ' Editing these columns closes the gate so Column_Changed does no row calculation.
         If (ccol = 0 Or ccol = 2 Or ccol = 3 Or ccol = 7) Then

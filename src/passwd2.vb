@@ -40,8 +40,8 @@ Public Class passwd2
         dba2.Dispose()
         maxrow2 = dt2.Rows.Count - 1
         If dt2.Rows.Count = 1 Then
-            If Not IsDBNull(dt2.Rows(0).Item(6)) Then
-                If TextBox2.Text = Trim(dt2.Rows(0).Item(6)) Then
+            If Not IsDBNull(dt2.Rows(0).Item(4)) Then
+                If TextBox2.Text = Trim(dt2.Rows(0).Item(4)) Then
                     okflg2 = True
                     passwdok2 = True
                     pass2param(11) = TextBox1.Text
