@@ -166,6 +166,7 @@ Partial Public Class prdenq2
         ts1.AllowSorting = True
         ' AllowSorting lets a header click reorder the view; the row numbers keep the order in
         ' which rows matched, by prd_code.
+        DataGrid1.TableStyles.Clear()
         DataGrid1.TableStyles.Add(ts1)
 
         seltable1.Clear()
