@@ -6,9 +6,14 @@ Public Class InvoiceTests
     Private Function OpenInvoice(pgm As String, Optional start As Boolean = True) As InvoiceEntryForm
         If start Then
             TestDb.Start()
+            For Each table In {"product", "prd_key", "stock_qty", "invd1", "invd2", "inv_his", "ctrl_invno"}
+                Sql("DELETE FROM " & table)
+            Next
             Sql("INSERT INTO product (prd_code, prd_desc1, prd_brand, sell_price1) VALUES ('P001', 'Blue Pen 藍筆', 'PILOT', 10), ('P002', 'Notebook 筆記簿', 'MUJI', 25), ('P003', 'Eraser 擦膠', 'MUJI', 4)")
             Sql("INSERT INTO prd_key (prd_key, prd_code, bar_pk) VALUES ('4891234567890', 'P001', 1)")
-            Sql("INSERT INTO stock_qty (shop, prd_code, qty) VALUES ('01', 'P001', 100), ('01', 'P002', 50), ('01', 'P003', 20)")
+            ' A shop code that is not a number.
+            shopno = "S1"
+            Sql("INSERT INTO stock_qty (shop, prd_code, qty) VALUES ('S1', 'P001', 100), ('S1', 'P002', 50), ('S1', 'P003', 20)")
             TestDb.Sh("sqlite3 '" & TestDb.DataDir & "guser.dat' ""UPDATE pgmid SET grade = '0' WHERE pgmid LIKE 'dp00%'""")
         End If
         Ui.Run(Sub()
@@ -54,6 +59,19 @@ Public Class InvoiceTests
         Press(Keys.F12, 2000)
     End Sub
 
+    ''' <summary>The number the first sale of a database gets: 1, the year, 0000001.</summary>
+    Private ReadOnly FirstInvoice As String = "1" & Format(Today, "yy") & "0000001"
+
+    ''' <summary>Saves a sale, then opens the invoice screen in another mode of the menu and reads that invoice.</summary>
+    Private Function SavedThenOpened(lines As String(), paid As String, pgm As String) As InvoiceEntryForm
+        OpenInvoice("dp001")
+        Sale(lines, paid)
+        Ui.CloseAll()
+        Dim f = OpenInvoice(pgm, start:=False)
+        Type(FirstInvoice)
+        Return f
+    End Function
+
     Private Function Rows(query As String) As String()
         Return Sql(query).Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray.Select(Function(x) x.ToString()))).ToArray()
     End Function
@@ -78,20 +96,177 @@ Public Class InvoiceTests
         Dim started = Now.AddSeconds(-1)
         Assert.Equal("NEW", Ui.Get(Function() f.TextBox0.Text))
         Sale({"4891234567890", "3+P002"}, "100")
-        Dim invno = "1" & Format(Today, "yy") & "0000001"
-        Assert.Equal({"CASH 100 15 85 85"}, Rows("SELECT payment_code1, payment_receipt1, cash_exchange1, total_amt1, total_amt2 FROM invd1 WHERE inv_no = '" & invno & "'"))
+        Assert.Equal({"CASH 100 15 85 85"}, Rows("SELECT payment_code1, payment_receipt1, cash_exchange1, total_amt1, total_amt2 FROM invd1 WHERE inv_no = '" & FirstInvoice & "'"))
         Assert.Equal({"1 P001 BLUE PEN 藍筆 1 10 10", "2 P002 NOTEBOOK 筆記簿 3 25 75"}, Rows("SELECT row_seq, prd_code, prd_desc, prd_qty, u_sell_price1, u_amt FROM invd2 ORDER BY row_seq"))
         Assert.Equal({"P001 99", "P002 47"}, Rows("SELECT prd_code, qty FROM stock_qty WHERE prd_code < 'P003' ORDER BY prd_code"))
         Assert.Equal({"600201 P001 1 10", "600201 P002 3 75"}, Rows("SELECT trn_type, prd_code, prd_qty, amt FROM inv_his ORDER BY row_seq"))
         Assert.Equal({"1" & Format(Today, "yy") & "0000002"}, Rows("SELECT invno FROM ctrl_invno"))
-        ' (Ghostscript in cups-pdf writes some of the receipt's first glyphs as pictures, not text.)
+        ' Two copies, the second "For Account Record" (Ghostscript in cups-pdf writes many of a
+        ' receipt's Latin letters and digits as drawings, so the checks keep to its Chinese text).
         Dim printed = Receipts(started, 2)
-        Assert.Contains("NOTEBOOK 筆記簿", printed(0))
-        Assert.Matches("總金額 +: +85\.0", printed(0))
-        Assert.Matches("現金找續 : +15\.0", printed(0))
+        Assert.Contains("筆記簿", printed(0))
+        Assert.Contains("現金找續", printed(0))
         Assert.Contains("會計記錄", printed(1))
         ' The next sale starts.
         Assert.Equal("NEW", Ui.Get(Function() f.TextBox0.Text))
         Assert.Empty(Messages)
+    End Sub
+
+    <Fact>
+    Public Sub UnpaidBalanceIsRefused()
+        Dim f = OpenInvoice("dp001")
+        Sale({"P003"}, "1")
+        Assert.Contains("付款不足", Messages)
+        Assert.Empty(Rows("SELECT inv_no FROM invd1"))
+    End Sub
+
+    <Fact>
+    Public Sub AmendedQuantityMovesStockAndHistoryAndReprints()
+        Dim f = SavedThenOpened({"4891234567890", "1200+P003"}, "5000", "dp002")
+        Assert.Equal("1200", Ui.Get(Function() f.DataGrid1(1, 4).ToString()))
+        Ui.Run(Sub() f.DataGrid1.CurrentCell = New DataGridCell(1, 4))
+        Type("1000")
+        Ui.Run(Sub() f.TextBox8.Focus())
+        Press(Keys.F12, 2000)
+        Assert.Equal({"P001 99", "P003 -980"}, Rows("SELECT prd_code, qty FROM stock_qty WHERE prd_code <> 'P002' ORDER BY prd_code"))
+        Assert.Equal({"P001 1 10", "P003 1000 4000"}, Rows("SELECT prd_code, prd_qty, amt FROM inv_his ORDER BY row_seq"))
+        Assert.Equal({"5000 990 4010"}, Rows("SELECT payment_receipt1, cash_exchange1, total_amt2 FROM invd1"))
+        Dim started = Now.AddSeconds(-1)
+        Ui.Run(Sub() f.print_butt.PerformClick())
+        Assert.Contains("擦膠", Receipts(started, 1)(0))
+    End Sub
+
+    <Fact>
+    Public Sub DeletedLinesAreLeftOutOfTheSave()
+        Dim f = OpenInvoice("dp001")
+        For Each line In {"P001", "P002", "P003"}
+            Type(line)
+        Next
+        ' "D" on a middle line deletes it.
+        Ui.Run(Sub() f.DataGrid1.CurrentCell = New DataGridCell(1, 1))
+        Type("D")
+        Type("0")
+        Press(Keys.F2)
+        Type("100")
+        ' Back in the grid, "D" on the last line blanks it; a line after it, then Alt+S from the grid.
+        Ui.Run(Sub()
+                   f.DataGrid1.Focus()
+                   f.DataGrid1.CurrentCell = New DataGridCell(1, 1)
+               End Sub)
+        Type("D")
+        Ui.Run(Sub() f.DataGrid1.CurrentCell = New DataGridCell(2, 1))
+        Type("P002")
+        Send("%s", 2000)
+        Assert.Empty(Messages)
+        Assert.Equal({"1 P001 1", "3 P002 1"}, Rows("SELECT row_seq, prd_code, prd_qty FROM invd2 ORDER BY row_seq"))
+        Assert.Equal({"100 65 35"}, Rows("SELECT payment_receipt1, cash_exchange1, total_amt2 FROM invd1"))
+    End Sub
+
+    <Fact>
+    Public Sub HeldSaleNeedsNoPaymentAndWritesNoHistory()
+        Dim f = OpenInvoice("dp001")
+        Type("P003")
+        Type("0")
+        Ui.Run(Sub() f.TextBox17.Focus())
+        Send("y")
+        Press(Keys.F12, 2000)
+        Assert.Empty(Messages)
+        Assert.Equal({"Y 0 4"}, Rows("SELECT hold, payment_receipt1, total_amt2 FROM invd1"))
+        Assert.Empty(Rows("SELECT prd_code FROM inv_his"))
+        Assert.Equal({"19"}, Rows("SELECT qty FROM stock_qty WHERE prd_code = 'P003'"))
+    End Sub
+
+    <Fact>
+    Public Sub DepositIsTakenThenCompletedOnTheNextBusinessDay()
+        Dim f = OpenInvoice("dp001")
+        Type("3+P002")
+        Type("0")
+        Press(Keys.F2)
+        Type("30")
+        Ui.Run(Sub() f.TextBox18.Focus())
+        Send("Y")
+        Press(Keys.F12, 2000)
+        Assert.Empty(Messages)
+        Assert.Equal({"Y 30 N " & Format(Today, "yyyyMMdd")}, Rows("SELECT deposit, deposit_amt1, deposit_completed, DATE_FORMAT(deposit_date, '%Y%m%d') FROM invd1"))
+        Assert.Empty(Rows("SELECT prd_code FROM inv_his"))
+        ' The next business day the rest is paid (EPS, F3) and the invoice completes.
+        Ui.CloseAll()
+        todate1 = Today.AddDays(1)
+        f = OpenInvoice("dp002", start:=False)
+        Type(FirstInvoice)
+        Assert.Equal("45.00", Ui.Get(Function() f.TextBox6.Text))
+        Ui.Run(Sub() f.TextBox10.Focus())
+        Press(Keys.F3)
+        Type("45")
+        Press(Keys.F12, 2000)
+        Assert.Empty(Messages)
+        Assert.Equal({"Y Y CASH 30 EPS 45"}, Rows("SELECT deposit, deposit_completed, payment_code1, payment_receipt1, payment_code2, payment_receipt2 FROM invd1"))
+        Assert.Equal({"600201 P002 3"}, Rows("SELECT trn_type, prd_code, prd_qty FROM inv_his"))
+    End Sub
+
+    <Fact>
+    Public Sub DiscountChangeIsKeptWithTheSupervisorsPasswordAndRevertedWithoutIt()
+        Dim f = OpenInvoice("dp001")
+        Type("P002")
+        ' Types a discount % on the line, then gives passwd2 a user and password (and cancels it if it stays).
+        Dim supervisor = Function(discount As String, user As String, password As String) As String
+                             Ui.Run(Sub() f.DataGrid1.CurrentCell = New DataGridCell(0, 6))
+                             Send(discount)
+                             Ui.Run(Sub() SendKeys.Send("{Enter}"))
+                             Dim pw As passwd2 = Nothing
+                             For i = 1 To 30
+                                 Thread.Sleep(200)
+                                 pw = Open(Of passwd2)()
+                                 If pw IsNot Nothing Then Exit For
+                             Next
+                             Dim shown = Ui.Get(Function() pw.passlabel01.Text)
+                             Ui.Run(Sub()
+                                        pw.TextBox1.Text = user
+                                        pw.TextBox2.Text = password
+                                        pw.Button1.PerformClick()
+                                    End Sub)
+                             Ui.Wait()
+                             If Open(Of passwd2)() IsNot Nothing Then Ui.Run(Sub() pw.Button2.PerformClick())
+                             Ui.Wait()
+                             Return shown
+                         End Function
+        Assert.Equal("P002 NOTEBOOK 筆記簿" & vbLf & "折扣%  由  改為 90 ", supervisor("90", "ADMIN", "1234"))
+        Assert.Equal(22.5, Ui.Get(Function() CDbl(f.DataGrid1(0, 7))))
+        Assert.Equal("P002 NOTEBOOK 筆記簿" & vbLf & "折扣%  由 90 改為 80 ", supervisor("80", "ADMIN", "9999"))
+        Assert.Contains("密碼錯誤", Messages)
+        Assert.Equal(90.0, Ui.Get(Function() CDbl(f.DataGrid1(0, 6))))
+        Ui.Run(Sub() f.DataGrid1.CurrentCell = New DataGridCell(1, 1))
+        Sale({}, "22.5")
+        Assert.Equal({"90 22.5"}, Rows("SELECT u_discount1, u_amt FROM invd2"))
+    End Sub
+
+    <Fact>
+    Public Sub EnquiryRefusesChanges()
+        Dim f = SavedThenOpened({"P003"}, "10", "dp004")
+        Assert.Equal("P003", Ui.Get(Function() f.DataGrid1(0, 1).ToString()))
+        Ui.Run(Sub() f.DataGrid1.CurrentCell = New DataGridCell(0, 4))
+        Type("5")
+        Ui.Run(Sub() f.TextBox8.Focus())
+        Send("9")
+        Press(Keys.F12, 2000)
+        Assert.Equal("1", Ui.Get(Function() f.DataGrid1(0, 4).ToString()))
+        Assert.Equal("10.00", Ui.Get(Function() f.TextBox8.Text))
+        Assert.Equal({"10 1"}, Rows("SELECT payment_receipt1, (SELECT prd_qty FROM invd2) FROM invd1"))
+    End Sub
+
+    <Fact>
+    Public Sub ProductEnquiryFindsAProductByPartOfItsName()
+        Dim f = OpenInvoice("dp001")
+        Ui.Run(Sub() f.enq2_butt.PerformClick())
+        Dim enq = Open(Of prdenq2)()
+        For Each part In {"記簿", "eras"}
+            Ui.Run(Sub()
+                       enq.TextBox0.Text = part
+                       enq.search_butt.PerformClick()
+                   End Sub)
+        Next
+        Assert.Equal("P003", Ui.Get(Function() enq.DataGrid1(0, 1).ToString()))
+        Ui.Run(Sub() enq.copy_butt.PerformClick())
+        Assert.Equal("P003", Ui.Get(Function() Clipboard.GetText()))
     End Sub
 End Class
