@@ -269,4 +269,19 @@ Public Class InvoiceTests
         Ui.Run(Sub() enq.copy_butt.PerformClick())
         Assert.Equal("P003", Ui.Get(Function() Clipboard.GetText()))
     End Sub
+
+    <Fact>
+    Public Sub OldInvoicesAreBrowsedFromTheDailyClosesTables()
+        TestDb.Start()
+        Sql("DELETE FROM invh1")
+        Sql("DELETE FROM invh2")
+        Sql("INSERT INTO invh1 (shop, inv_no, inv_date, inv_ctime, inv_mtime, payment_code1, payment_receipt1, total_amt1, total_amt2) VALUES ('01', 'H001', NOW(), NOW(), NOW(), 'CASH', 50, 50, 50), ('01', 'H002', NOW(), NOW(), NOW(), 'VISA', 20, 20, 20)")
+        Sql("INSERT INTO invh2 (shop, inv_no, row_seq, prd_code, prd_desc, prd_qty, u_sell_price1, u_amt) VALUES ('01', 'H001', 1, 'P009', 'OLD PEN', 5, 10, 50), ('01', 'H002', 1, 'P008', 'OLD INK', 1, 20, 20)")
+        Dim f = OpenInvoice("dp003", start:=False)
+        Type("H001")
+        Assert.Equal("P009 50.00", Ui.Get(Function() f.DataGrid1(0, 1).ToString() & " " & f.TextBox8.Text))
+        ' The old invoices run newest first (H002, H001): Up from H001 goes to H002.
+        Ui.Run(Sub() f.up_butt.PerformClick())
+        Assert.Equal("H002 P008", Ui.Get(Function() f.TextBox0.Text & " " & f.DataGrid1(0, 1).ToString()))
+    End Sub
 End Class
