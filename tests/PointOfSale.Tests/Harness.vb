@@ -70,6 +70,22 @@ Public Module Ui
         Run(Sub() Application.DoEvents())
     End Sub
 
+    Private Declare Function XOpenDisplay Lib "libX11" (ByVal name As IntPtr) As IntPtr
+    Private Declare Function XSetInputFocus Lib "libX11" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
+    Private Declare Function XCloseDisplay Lib "libX11" (ByVal display As IntPtr) As Integer
+
+    ''' <summary>
+    ''' Gives form the keyboard focus as a click on it would, so that it is the active form that
+    ''' SendKeys types into (Xvfb has no window manager to activate it).
+    ''' </summary>
+    Public Sub Activate(form As Form)
+        Dim handle As IntPtr = [Get](Function() form.Handle)
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(display, handle, 2, IntPtr.Zero)
+        XCloseDisplay(display)
+        Wait()
+    End Sub
+
     ''' <summary>The open form of type T (Nothing when there is none).</summary>
     Public Function Open(Of T As Form)() As T
         Return [Get](Function() Application.OpenForms.OfType(Of T)().LastOrDefault())
