@@ -14,14 +14,14 @@ Partial Public Class PurchaseForm
     Dim rowIndex As Integer
 
     Dim selsqlstr32 As String
-    Dim seldt32 As DataTable
+    Dim seldt32 As New DataTable
     Dim seldbopenrst32 As Integer
 
-    Dim ComboBox() As ComboBox
+    Dim ComboBox(7) As ComboBox
     Dim _amountDecimalFactor As Integer
 
     '購貨過數
-    Private Sub posting_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub posting_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles posting_butt.Click
         Dim tempqtystr As String = Nothing
         If testPgmLogicOn Then testPgmLogic &= "save_butt_click | "
         Dim purchd1dt As New DataTable
@@ -345,16 +345,16 @@ errorhandle:
     End Sub
 
 
-    Private Sub del_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub del_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles del_butt.Click
         If testPgmLogicOn Then testPgmLogic &= "del_butt_click | "
     End Sub
 
-    Private Sub exit_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub exit_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles exit_butt.Click
         If testPgmLogicOn Then testPgmLogic &= "exit_butt_click | "
         Me.Close()
     End Sub
 
-    Private Sub up_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub up_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles up_butt.Click
         If testPgmLogicOn Then testPgmLogic &= "up_butt_clock | "
         ' With no records in the browse list, there is nothing to move to.
         If seldt1.Rows.Count = 0 Then Exit Sub
@@ -369,7 +369,7 @@ errorhandle:
         textbox(0).Focus()
     End Sub
 
-    Private Sub down_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub down_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles down_butt.Click
         If testPgmLogicOn Then testPgmLogic &= "down_butt_click | "
         If seldt1.Rows.Count = 0 Then Exit Sub
         ' A negative index resets to the first record instead of stepping forward.
@@ -384,22 +384,22 @@ errorhandle:
         textbox(0).Focus()
     End Sub
 
-    Private Sub enq2_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub enq2_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles enq2_butt.Click
         Dim enq2 As Form = New prdenq2
         enq2.Show()
     End Sub
 
-    Private Sub DateTimePicker1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub DateTimePicker1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker1.KeyPress
         Dim key As Short = Asc(e.KeyChar) : entertotab(key)
     End Sub
 
     ''' <summary>
     ''' The picked date is formatted and copied into the date field; textleave marks the field as
-    ''' entered.
+    ''' entered. Mono's DateTimePicker raises only ValueChanged when a date is picked.
     ''' </summary>
-    Private Sub DateTimePicker1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DateTimePicker1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DateTimePicker1.TextChanged, DateTimePicker1.ValueChanged
         Dim tempdate As Date = DateTimePicker1.Value : FormatDate(tempdate) : textleave = True
-        textbox(1).Text = tempdate
+        textbox(1).Text = Formatdate2(tempdate)
     End Sub
 
     ''' <summary>

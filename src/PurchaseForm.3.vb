@@ -11,10 +11,10 @@ Partial Public Class PurchaseForm
     Dim ChoiceKey As Boolean
     Dim UpDownkey As Boolean
     Dim selsqlstr4 As String
-    Dim seldt4 As DataTable
+    Dim seldt4 As New DataTable
     Dim seldbopenrst4, selmaxrow4 As Integer
     Dim selsqlstr7 As String
-    Dim seldt7 As DataTable
+    Dim seldt7 As New DataTable
     Dim seldbopenrst7, selmaxrow7 As Integer
     ''' <summary>
     ''' Months of purchase history shown in the purchase pick list.

@@ -8,7 +8,7 @@ Partial Public Class PurchaseForm
 
     Dim selmaxrow31 As Integer
     Dim selsqlstr33 As String   'stock_qty
-    Dim seldt33 As DataTable
+    Dim seldt33 As New DataTable
     Dim seldbopenrst33 As Integer
     Dim checknegativestock As Boolean
     Dim crow As Integer
@@ -427,7 +427,7 @@ err_Renamed:
         Resume Next
     End Sub
 
-    Private Sub DataGrid1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.GotFocus
         If testPgmLogicOn = True Then testPgmLogic = testPgmLogic & "DataGrid1_GotFocus-"
         If myGridTable.Rows.Count <= 0 Then
         Else
@@ -446,7 +446,7 @@ err_Renamed:
     ''' <summary>
     ''' Each time focus enters the grid, the edit state is reset and input is accepted again.
     ''' </summary>
-    Private Sub DataGrid1_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.Enter
         If testPgmLogicOn Then
             testPgmLogic = testPgmLogic & "DataGrid1_Enter-"
         End If

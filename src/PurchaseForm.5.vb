@@ -22,13 +22,13 @@ Partial Public Class PurchaseForm
     Dim printingno1 As Integer
     Dim preview As Boolean
     Dim _headerSql As String
-    Dim _headerTable As DataTable
+    Dim _headerTable As New DataTable
     Dim dbopenrst1p As Integer
     Dim _detailSql As String
-    Dim _detailTable As DataTable
+    Dim _detailTable As New DataTable
     Dim dbopenrst2p As Integer
 
-    Private Sub DataGrid1_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid1_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.CurrentCellChanged
         If testPgmLogicOn = True Then
             testPgmLogic = testPgmLogic & "DataGrid1_CurrentCellChanged-"
         End If
@@ -106,7 +106,7 @@ ErrSub:
         Resume Next
     End Sub
 
-    Private Sub DataGrid1_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs)
+    Private Sub DataGrid1_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles DataGrid1.HelpRequested
         If testPgmLogicOn = True Then
             testPgmLogic = testPgmLogic & "DataGrid1_HelpRequested-"
         End If
@@ -133,7 +133,7 @@ ErrSub:
         Resume Next
     End Sub
 
-    Private Sub DataGrid1_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.Leave
         If testPgmLogicOn = True Then
             testPgmLogic = testPgmLogic & "DataGrid1_Leave-"
         End If
@@ -181,7 +181,7 @@ ErrSub:
         Return Replace(Replace(value, "\", "\\"), "'", "''")
     End Function
 
-    Private Sub print_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub print_butt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles print_butt.Click
         If PrintDocument1.PrinterSettings.IsValid = False Then
             MsgBox("沒有設定印表機", MsgBoxStyle.OkOnly)
             Exit Sub
@@ -237,7 +237,7 @@ errexit:
 
     End Sub
 
-    Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs)
+    Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
 
         PrintDocument1.DefaultPageSettings.Margins.Top = 0
         PrintDocument1.DefaultPageSettings.Margins.Left = 0
@@ -278,7 +278,7 @@ errexit:
         End If
     End Sub
 
-    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Dim line1 As String
         Dim linefont, font1, font2 As System.Drawing.Font
         Dim startx As Single = 0
@@ -326,11 +326,11 @@ errexit:
 
     End Sub
 
-    Private Sub PrintPreviewDialog1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PrintPreviewDialog1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintPreviewDialog1.GotFocus
         PrintPreviewDialog1.Location = New System.Drawing.Point(50, 50)
     End Sub
 
-    Private Sub PrintPreviewDialog1_Closed(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PrintPreviewDialog1_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintPreviewDialog1.Closed
         PrintDocument1.Dispose()
         ' Both objects are disposed after a preview and replaced with new ones, so the next print
         ' starts from fresh objects.

@@ -3,22 +3,22 @@ Partial Public Class PurchaseForm
     Dim newflag As Boolean
     Dim Sortkey As String
     Dim tableno1 As Integer
-    Dim tableno1FldNo() As Integer
+    Dim tableno1FldNo(7) As Integer
     Dim tableno1DispfldMax As Integer
     Dim tableno2 As Integer
-    Dim tableno2FldNo() As Integer
+    Dim tableno2FldNo(8) As Integer
     Dim tableno2DispfldMax As Integer
     Private selsqlstr1 As String
-    Private seldt1 As DataTable
+    Private seldt1 As New DataTable
     Private seldbopenrst1 As Integer
     Private selmaxrow1 As Integer
     Private selsqlstr31 As String
-    Private seldt31 As DataTable
+    Private seldt31 As New DataTable
     Private seldbopenrst31 As Integer
-    Dim textbox() As TextBox
-    Dim myGridTable As DataTable
+    Dim textbox(7) As TextBox
+    Dim myGridTable As New DataTable
     Dim Gridmaxrow As Integer
-    Private Sub save_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub save_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles save_butt.Click
         If testPgmLogicOn Then testPgmLogic = testPgmLogic & "save_butt_click | "
         Dim orows As DataRow
         Dim j, i, Returnrow As Integer

@@ -48,6 +48,7 @@ Public Class mainfrm2
             Case "ms002" : pgmform = New CategoryForm
             Case "ms003" : pgmform = New VendorForm
             Case "ms004" : pgmform = New RemarkForm
+            Case "dp005" : pgmform = New PurchaseForm
             Case "dp007" : pgmform = New DailyCloseForm
             Case "dp008" : pgmform = New ReprintDailyReportForm
             Case "sm001" : pgmform = New UserDataForm
