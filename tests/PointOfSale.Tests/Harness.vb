@@ -145,6 +145,8 @@ Public Module TestDb
     Private Sub Prepare()
         If prepared Then Return
         prepared = True
+        ' A folder left by an earlier run with the same process id would keep its changed guser.dat.
+        Sh("rm -rf '" & DataDir & "'")
         Directory.CreateDirectory(DataDir & "backup")
         Sh("cp -r '" & RepoDir & "/data/txt' '" & DataDir & "' 2>/dev/null; sqlite3 '" & DataDir & "guser.dat' < '" & RepoDir & "/data/guser.sql'")
         Sh("mysql -upos -ppos -e 'DROP DATABASE IF EXISTS " & Name & "; CREATE DATABASE " & Name & " CHARACTER SET utf8mb4'")
