@@ -10,8 +10,8 @@ Public Class PurchaseTests
     End Sub
 
     ''' <summary>
-    ''' The purchase screen opened from the menu (user ADMIN), after the program's start, with no purchases,
-    ''' vendor VU1, products PU1 (10 in stock, 10 bought earlier at 10.00) and PU2.
+    ''' The purchase screen opened from the menu by user ADMIN after the program's start, with no
+    ''' purchases, vendor VU1, products PU1 (10 in stock, 10 bought earlier at 10.00) and PU2.
     ''' </summary>
     Private Function OpenPurchase(Optional arrange As Boolean = True) As PurchaseForm
         If arrange Then
@@ -41,7 +41,10 @@ Public Class PurchaseTests
         Return f
     End Function
 
-    ''' <summary>New, two lines typed into the grid (PU1 5 at 12.50; PU2 3 at 20.00, 90%), vendor VU1.</summary>
+    ''' <summary>
+    ''' New, two lines typed into the grid (PU1 5 at 12.50; PU2 3 at 20.00, 90%), vendor VU1. Mono's
+    ''' grid keeps the column on Enter (Home, Tab go back to the code) and is left by a click.
+    ''' </summary>
     Private Sub EnterPurchase(f As PurchaseForm)
         Ui.Run(Sub() f.new_butt.PerformClick())
         Ui.Wait()
