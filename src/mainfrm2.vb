@@ -53,6 +53,7 @@ Public Class mainfrm2
             Case "dp002" : pgmform = New InvoiceEntryForm
             Case "dp003" : hinv = True : pgmform = New InvoiceEntryForm
             Case "dp004" : enquiry = True : pgmform = New InvoiceEntryForm
+            Case "dp005" : pgmform = New PurchaseForm
             Case "dp007" : pgmform = New DailyCloseForm
             Case "dp008" : pgmform = New ReprintDailyReportForm
             Case "rp001" : pgmform = New ComboBoxForm
