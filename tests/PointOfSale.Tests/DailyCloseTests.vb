@@ -55,8 +55,7 @@ Public Class DailyCloseTests
             Ui.Activate(inv)
             Ui.Run(Sub() inv.DataGrid1.Focus())
         Next
-        ' (Disposed, not closed: Mono validates every box on Close, the invoice screen's disabled ones too.)
-        Ui.Run(Sub() inv.Dispose())
+        Ui.CloseAll()
         Dim f = MasterDataMenu.OpenProgram(Of DailyCloseForm)("dp007")
         Dim preview = Ui.Get(Function() f.TextBox1.Text)
         Ui.Answers.Enqueue(DialogResult.Yes)
@@ -111,7 +110,6 @@ Public Class DailyCloseTests
         Dim old = Invoices("dp003")
         Type(inv2)
         Assert.Equal("VISA", Ui.Get(Function() old.TextBox7.Text))
-        Ui.Run(Sub() old.Dispose())
     End Sub
 
     <Fact>
