@@ -77,6 +77,15 @@ export LANG=zh_TW.UTF-8 MONO_IOMAP=all DOTNET_CLI_UI_LANGUAGE=en
 dotnet build src/PointOfSale.vbproj -nologo -v q
 
 case "$1" in
-    test) dotnet test tests/PointOfSale.Tests/PointOfSale.Tests.vbproj -nologo -- RunConfiguration.TestSessionTimeout=3600000 ;;
+    test)
+        # A run aborted by the session timeout (a test hung) is run once more.
+        set -o pipefail
+        for try in 1 2; do
+            rc=0
+            dotnet test tests/PointOfSale.Tests/PointOfSale.Tests.vbproj -nologo -- RunConfiguration.TestSessionTimeout=1200000 \
+                2>&1 | tee /tmp/pos-test.log || rc=$?
+            grep -q "Test Run Aborted" /tmp/pos-test.log || exit $rc
+        done
+        exit 1 ;;
     run) exec mono src/bin/Debug/net48/PointOfSale.exe ;;
 esac

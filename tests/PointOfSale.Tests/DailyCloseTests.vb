@@ -99,7 +99,7 @@ Public Class DailyCloseTests
         Assert.Equal(1, Sql("SELECT * FROM post_todate WHERE post_date = CURDATE()").Rows.Count)
         Assert.Equal({"P001 99", "P002 47", "P003 19"}, Rows("SELECT prd_code, qty FROM stock_qty_his WHERE post_date = CURDATE() ORDER BY prd_code"))
         ' The backup was dumped before the move; the marker file is gone and the screen closed.
-        Assert.Contains("'" & inv2 & "'", File.ReadAllText(Directory.GetFiles(TestDb.DataDir & "backup", "posbackup*.sql").Single()))
+        Assert.Contains("'" & inv2 & "'", File.ReadAllText(TestDb.DataDir & "backup/posbackup" & Trim(File.ReadAllLines(TestDb.DataDir & "backup.txt")(0)) & ".sql"))
         Assert.False(File.Exists(TestDb.DataDir & "updating.txt"))
         Assert.Null(Open(Of DailyCloseForm)())
         Dim report = PrintedReport(started, "------------------------- -----------")

@@ -12,6 +12,8 @@ Public Module Ui
     Private marshal As Control
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Answers As New Queue(Of DialogResult)
+    ' An error that a form's event handler did not catch (Mono would show a dialog that no test closes).
+    Private handlerError As Exception
 
     Private Sub EnsureStarted()
         If marshal IsNot Nothing Then Return
@@ -22,6 +24,7 @@ Public Module Ui
                                 Dim closer As New Windows.Forms.Timer With {.Interval = 100}
                                 AddHandler closer.Tick, AddressOf CloseMessageBoxes
                                 closer.Start()
+                                AddHandler Application.ThreadException, Sub(sender, e) handlerError = e.Exception
                                 ready.Set()
                                 Application.Run()
                             End Sub)
@@ -55,6 +58,8 @@ Public Module Ui
                                      err = ex
                                  End Try
                              End Sub, MethodInvoker))
+        If err Is Nothing Then err = handlerError
+        handlerError = Nothing
         If err IsNot Nothing Then Throw New Exception(err.ToString(), err)
     End Sub
 
@@ -93,6 +98,7 @@ Public Module Ui
 
     ''' <summary>Closes every form without bringing the menu back.</summary>
     Public Sub CloseAll()
+        handlerError = Nothing
         Run(Sub()
                 mainmenu = 0
                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
@@ -150,7 +156,7 @@ Public Module TestDb
         ' A folder left by an earlier run with the same process id would keep its changed guser.dat.
         Sh("rm -rf '" & DataDir & "'")
         Directory.CreateDirectory(DataDir & "backup")
-        Sh("cp -r '" & RepoDir & "/data/txt' '" & DataDir & "' 2>/dev/null; sqlite3 '" & DataDir & "guser.dat' < '" & RepoDir & "/data/guser.sql'")
+        Sh("cp -r '" & RepoDir & "/data/txt' '" & DataDir & "' 2>/dev/null")
         Sh("mysql -upos -ppos -e 'DROP DATABASE IF EXISTS " & Name & "; CREATE DATABASE " & Name & " CHARACTER SET utf8mb4'")
         Sh("mysql -upos -ppos " & Name & " < '" & RepoDir & "/data/paymeth.sql'")
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Sh("mysql -upos -ppos -e 'DROP DATABASE IF EXISTS " & Name & "'; rm -rf '" & DataDir & "'")
@@ -164,6 +170,8 @@ Public Module TestDb
     ''' <summary>The program's start (startup1) on the test database, on the UI thread.</summary>
     Public Sub Start()
         Prepare()
+        ' Every test begins with the seeded users, rights and programs.
+        Sh("rm -f '" & DataDir & "guser.dat'; sqlite3 '" & DataDir & "guser.dat' < '" & RepoDir & "/data/guser.sql'")
         Ui.CloseAll()
         Ui.Run(Sub() startup1())
     End Sub
