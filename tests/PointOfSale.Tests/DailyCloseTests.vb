@@ -26,7 +26,7 @@ Public Class DailyCloseTests
 
     ''' <summary>The invoice screen, opened from the menu in the given mode.</summary>
     Private Function Invoices(pgm As String) As InvoiceEntryForm
-        Dim f = MasterDataMenu.OpenProgram(Of InvoiceEntryForm)(pgm)
+        Dim f = ProgramMenu.OpenProgram(Of InvoiceEntryForm)(pgm)
         Ui.Activate(f)
         Return f
     End Function
@@ -56,7 +56,7 @@ Public Class DailyCloseTests
             Ui.Run(Sub() inv.DataGrid1.Focus())
         Next
         Ui.CloseAll()
-        Dim f = MasterDataMenu.OpenProgram(Of DailyCloseForm)("dp007")
+        Dim f = ProgramMenu.OpenProgram(Of DailyCloseForm)("dp007")
         Dim preview = Ui.Get(Function() f.TextBox1.Text)
         Ui.Answers.Enqueue(DialogResult.Yes)
         Ui.Run(Sub() f.post_butt.PerformClick())
@@ -116,7 +116,7 @@ Public Class DailyCloseTests
     Public Sub ReprintPrintsTheSameTotals()
         CloseDay()
         Dim started = Now
-        Dim f = MasterDataMenu.OpenProgram(Of ReprintDailyReportForm)("dp008")
+        Dim f = ProgramMenu.OpenProgram(Of ReprintDailyReportForm)("dp008")
         Assert.Equal(Format(Today.AddDays(-1), "yyyy/MM/dd"), Ui.Get(Function() f.TextBox0.Text))
         Ui.Run(Sub()
                    f.TextBox0.Text = Format(Today, "yyMMdd")
@@ -136,11 +136,11 @@ Public Class DailyCloseTests
     <Fact>
     Public Sub NoInvoicesNothingToCloseAndNoCloseToReprint()
         Start()
-        Dim f = MasterDataMenu.OpenProgram(Of DailyCloseForm)("dp007")
+        Dim f = ProgramMenu.OpenProgram(Of DailyCloseForm)("dp007")
         Assert.Equal({Format(Today, "yyyy/MM/dd") & " 沒有發票"}, Messages)
         Assert.False(Ui.Get(Function() f.post_butt.Enabled))
         Ui.CloseAll()
-        Dim r = MasterDataMenu.OpenProgram(Of ReprintDailyReportForm)("dp008")
+        Dim r = ProgramMenu.OpenProgram(Of ReprintDailyReportForm)("dp008")
         Ui.Answers.Enqueue(DialogResult.Yes)
         Ui.Run(Sub() r.post_butt.PerformClick())
         Assert.Contains("沒有資料記錄, 請再選擇 !!", Messages)

@@ -176,3 +176,28 @@ Public Module TestDb
         Ui.Run(Sub() startup1())
     End Sub
 End Module
+
+''' <summary>Opens a program from the menu as a user does, signing in (as ADMIN) where it asks.</summary>
+Friend Module ProgramMenu
+    Function OpenProgram(Of T As Form)(pgm As String, Optional user As String = "ADMIN", Optional passwd As String = "1234") As T
+        Ui.Run(Sub()
+                   Dim menu As New mainfrm2
+                   menu.Show()
+                   For Each group As TreeNode In menu.TreeView1.Nodes
+                       For Each node As TreeNode In group.Nodes
+                           If Trim(CType(node.Tag, DataRow).Item(0)) = pgm Then menu.openpgm(node.Tag) : Exit Sub
+                       Next
+                   Next
+               End Sub)
+        Dim login = Open(Of passwd1)()
+        If login IsNot Nothing Then
+            Ui.Run(Sub()
+                       login.TextBox1.Text = user
+                       login.TextBox2.Text = passwd
+                       login.Button1.PerformClick()
+                   End Sub)
+        End If
+        Ui.Wait()
+        Return Open(Of T)()
+    End Function
+End Module

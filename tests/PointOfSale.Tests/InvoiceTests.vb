@@ -16,16 +16,7 @@ Public Class InvoiceTests
             Sql("INSERT INTO stock_qty (shop, prd_code, qty) VALUES ('S1', 'P001', 100), ('S1', 'P002', 50), ('S1', 'P003', 20)")
             TestDb.Sh("sqlite3 '" & TestDb.DataDir & "guser.dat' ""UPDATE pgmid SET grade = '0' WHERE pgmid LIKE 'dp00%'""")
         End If
-        Ui.Run(Sub()
-                   Dim menu As New mainfrm2
-                   menu.Show()
-                   For Each group As TreeNode In menu.TreeView1.Nodes
-                       For Each node As TreeNode In group.Nodes
-                           If Trim(CType(node.Tag, DataRow).Item(0)) = pgm Then menu.openpgm(node.Tag) : Exit Sub
-                       Next
-                   Next
-               End Sub)
-        Dim f = Open(Of InvoiceEntryForm)()
+        Dim f = ProgramMenu.OpenProgram(Of InvoiceEntryForm)(pgm)
         Ui.Activate(f)
         Return f
     End Function

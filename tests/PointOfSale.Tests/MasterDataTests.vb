@@ -1,28 +1,3 @@
-''' <summary>Opens a program from the menu as a user does, signing in (as ADMIN) where it asks.</summary>
-Friend Module MasterDataMenu
-    Function OpenProgram(Of T As Form)(pgm As String, Optional user As String = "ADMIN", Optional passwd As String = "1234") As T
-        Ui.Run(Sub()
-                   Dim menu As New mainfrm2
-                   menu.Show()
-                   For Each group As TreeNode In menu.TreeView1.Nodes
-                       For Each node As TreeNode In group.Nodes
-                           If Trim(CType(node.Tag, DataRow).Item(0)) = pgm Then menu.openpgm(node.Tag) : Exit Sub
-                       Next
-                   Next
-               End Sub)
-        Dim login = Open(Of passwd1)()
-        If login IsNot Nothing Then
-            Ui.Run(Sub()
-                       login.TextBox1.Text = user
-                       login.TextBox2.Text = passwd
-                       login.Button1.PerformClick()
-                   End Sub)
-        End If
-        Ui.Wait()
-        Return Open(Of T)()
-    End Function
-End Module
-
 Public Class MasterDataTests
     ' New code typed into the code box, the description, then save (&n, code, &s).
     Private Sub AddBrand(f As BrandForm, code As String, text As String)
@@ -39,7 +14,7 @@ Public Class MasterDataTests
     Public Sub BrandAddBrowseDelete()
         TestDb.Start()
         Sql("DELETE FROM brand")
-        Dim f = MasterDataMenu.OpenProgram(Of BrandForm)("ms001")
+        Dim f = ProgramMenu.OpenProgram(Of BrandForm)("ms001")
         AddBrand(f, "b01", "第一品牌")
         Assert.Equal("品牌編號: B01 已經儲存", Ui.Get(Function() f.status.Text))
         AddBrand(f, "B02", "第二品牌")
@@ -83,7 +58,7 @@ Public Class MasterDataTests
     <Fact>
     Public Sub BrandDuplicateCodeRefused()
         TestDb.Start()
-        Dim f = MasterDataMenu.OpenProgram(Of BrandForm)("ms001")
+        Dim f = ProgramMenu.OpenProgram(Of BrandForm)("ms001")
         AddBrand(f, "D01", "第一品牌")
         Ui.Run(Sub()
                    f.new_butt.PerformClick()
@@ -105,9 +80,9 @@ Public Class MasterDataTests
         Sql("DELETE FROM " & table)
         Dim f As Form = Nothing
         Select Case pgm
-            Case "ms002" : f = MasterDataMenu.OpenProgram(Of CategoryForm)(pgm)
-            Case "ms003" : f = MasterDataMenu.OpenProgram(Of VendorForm)(pgm)
-            Case "ms004" : f = MasterDataMenu.OpenProgram(Of RemarkForm)(pgm)
+            Case "ms002" : f = ProgramMenu.OpenProgram(Of CategoryForm)(pgm)
+            Case "ms003" : f = ProgramMenu.OpenProgram(Of VendorForm)(pgm)
+            Case "ms004" : f = ProgramMenu.OpenProgram(Of RemarkForm)(pgm)
         End Select
         Dim c = Function(name As String) f.Controls.Find(name, True)(0)
         Ui.Run(Sub()

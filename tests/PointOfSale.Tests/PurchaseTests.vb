@@ -26,17 +26,7 @@ Public Class PurchaseTests
                 Sql(q)
             Next
         End If
-        Ui.Run(Sub()
-                   Dim menu As New mainfrm2
-                   menu.Show()
-                   menu.openpgm(menu.TreeView1.Nodes.Cast(Of TreeNode).SelectMany(Function(g) g.Nodes.Cast(Of TreeNode)) _
-                       .Select(Function(n) CType(n.Tag, DataRow)).First(Function(r) Trim(r(0)) = "dp005"))
-                   Dim login = Application.OpenForms.OfType(Of passwd1)().First()
-                   login.TextBox1.Text = "ADMIN"
-                   login.TextBox2.Text = "1234"
-                   login.Button1.PerformClick()
-               End Sub)
-        Dim f = Open(Of PurchaseForm)()
+        Dim f = ProgramMenu.OpenProgram(Of PurchaseForm)("dp005")
         Ui.Activate(f)
         Return f
     End Function

@@ -23,16 +23,7 @@ Public Class ReportTests
 
     ''' <summary>Opens a report from the menu as a user does.</summary>
     Private Function OpenReport(Of T As Form)(pgm As String) As T
-        Ui.Run(Sub()
-                   Dim menu As New mainfrm2
-                   menu.Show()
-                   For Each group As TreeNode In menu.TreeView1.Nodes
-                       For Each node As TreeNode In group.Nodes
-                           If Trim(CType(node.Tag, DataRow).Item(0)) = pgm Then menu.openpgm(node.Tag) : Exit Sub
-                       Next
-                   Next
-               End Sub)
-        Dim report = Open(Of T)()
+        Dim report = ProgramMenu.OpenProgram(Of T)(pgm)
         Assert.NotNull(report)
         Return report
     End Function

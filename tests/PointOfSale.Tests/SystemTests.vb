@@ -6,7 +6,7 @@ Public Class SystemTests
     <Fact>
     Public Sub UserAddAndDeleteWithItsProgramRights()
         TestDb.Start()
-        Dim f = MasterDataMenu.OpenProgram(Of UserDataForm)("sm001")
+        Dim f = ProgramMenu.OpenProgram(Of UserDataForm)("sm001")
         Ui.Run(Sub()
                    f.new_butt.PerformClick()
                    f.TextBox0.Text = "u01"
@@ -41,7 +41,7 @@ Public Class SystemTests
     <Fact>
     Public Sub ProgramPasswordMarksSaved()
         TestDb.Start()
-        Dim f = MasterDataMenu.OpenProgram(Of ProgramSettingsForm)("sm002")
+        Dim f = ProgramMenu.OpenProgram(Of ProgramSettingsForm)("sm002")
         Dim dp003 = GridRow(f.DataGrid1, "dp003"), ms004 = GridRow(f.DataGrid1, "ms004")
         Assert.Equal("Y", Ui.Get(Function() f.DataGrid1.Item(ms004, 4)))
         Ui.Run(Sub()
@@ -62,7 +62,7 @@ Public Class SystemTests
     Public Sub GrantedProgramIsAcceptedAtLogin()
         TestDb.Start()
         AddUser("U02", "2468")
-        Dim f = MasterDataMenu.OpenProgram(Of UserProgramSettingsForm)("sm003")
+        Dim f = ProgramMenu.OpenProgram(Of UserProgramSettingsForm)("sm003")
         Ui.Run(Sub()
                    f.TextBox0.Focus()
                    f.TextBox0.Text = "u02"
@@ -78,7 +78,7 @@ Public Class SystemTests
         Assert.Equal(1, Access("SELECT * FROM pgmaccess WHERE user_code = 'U02' AND pgmid = 'ms002'").Rows.Count)
         Ui.CloseAll()
         ' The menu's login for ms002 now lets U02 in.
-        Assert.NotNull(MasterDataMenu.OpenProgram(Of CategoryForm)("ms002", "U02", "2468"))
+        Assert.NotNull(ProgramMenu.OpenProgram(Of CategoryForm)("ms002", "U02", "2468"))
         Assert.Equal("U02", userstatus)
         Assert.Empty(Messages)
     End Sub
@@ -87,7 +87,7 @@ Public Class SystemTests
     Public Sub PasswordChangeNeedsOldPasswordAndConfirm()
         TestDb.Start()
         AddUser("U03", "1111")
-        Dim f = MasterDataMenu.OpenProgram(Of PasswordChangeForm)("sm004")
+        Dim f = ProgramMenu.OpenProgram(Of PasswordChangeForm)("sm004")
         Dim change = Sub(old As String, new1 As String, new2 As String)
                          Ui.Run(Sub()
                                     f.TextBox0.Focus()
@@ -115,7 +115,7 @@ Public Class SystemTests
     Public Sub BackupThenRestoreBringsBackADeletedRow()
         TestDb.Start()
         Sql("INSERT INTO brand (brand_code, brand) VALUES ('R01', '還原')")
-        Dim f = MasterDataMenu.OpenProgram(Of BackupRestoreForm)("sm005")
+        Dim f = ProgramMenu.OpenProgram(Of BackupRestoreForm)("sm005")
         Ui.Run(Sub() f.backup_butt.PerformClick())
         Assert.Equal("Backup 已經完成 !!!", Ui.Get(Function() f.status.Text))
         Assert.True(File.Exists(TestDb.DataDir & "backup/posbackup" & Format(Today, "yyyyMMdd") & ".sql"))
