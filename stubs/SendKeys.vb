@@ -1,14 +1,20 @@
 ' Stand-in for SendKeys where Mono's falls short: Mono types "%x" (Alt+x) into the focused control as
 ' a plain x, so no access key is pressed (keypress1s sends "%s" for F12, the "&s" of a save button).
 ' Here "%x" presses the access key x on the active form after the current event, as Alt+x does on
-' Windows; every other key string goes to Mono's SendKeys as it is. Being in the program's
-' namespace, this class is found before System.Windows.Forms.SendKeys.
+' Windows. Mono also delivers the braced key of plain text followed by one key in braces (keypress2s'
+' "CASH{Tab}") before the text, so the text is sent first and the braced key after it has arrived.
+' Every other key string goes to Mono's SendKeys as it is. Being in the program's namespace, this
+' class is found before System.Windows.Forms.SendKeys.
 Public Class SendKeys
 
     Public Shared Sub Send(ByVal text As String)
         Dim active As Form = Form.ActiveForm
+        Dim brace As Integer = text.IndexOfAny("+^%~(){}[]".ToCharArray())
         If text.Length = 2 AndAlso text.StartsWith("%") AndAlso active IsNot Nothing Then
             active.BeginInvoke(New MethodInvoker(Sub() PressAccessKey(active, text(1))))
+        ElseIf brace > 0 AndAlso text(brace) = "{"c AndAlso text.IndexOf("}"c) = text.Length - 1 AndAlso active IsNot Nothing Then
+            System.Windows.Forms.SendKeys.Send(text.Substring(0, brace))
+            active.BeginInvoke(New MethodInvoker(Sub() System.Windows.Forms.SendKeys.Send(text.Substring(brace))))
         Else
             System.Windows.Forms.SendKeys.Send(text)
         End If
