@@ -81,12 +81,15 @@ Partial Public Class InvoiceEntryForm
             GoTo bye
         End If
         sqlstr = "N"
+        Dim storedCompleted As String = "N"
         If dbopenrst > 0 Then
-            ' sqlstr keeps column 26 of the header as stored before this save, defaulting to "N";
-            ' it decides the deposit skip further down.
+            ' sqlstr and storedCompleted keep columns 26 (deposit) and 29 (deposit_completed) of the
+            ' header as stored before this save, defaulting to "N"; they decide the deposit skip
+            ' further down.
             If Not IsDBNull(masterfile.Rows(0).Item(26)) Then
                 sqlstr = masterfile.Rows(0).Item(26)
             End If
+            If Not IsDBNull(masterfile.Rows(0).Item(29)) Then storedCompleted = masterfile.Rows(0).Item(29)
         End If
         status.Text = ""
         ' The date and time go into textbox(1) and textbox(2) first so the header loop below
@@ -282,9 +285,10 @@ Partial Public Class InvoiceEntryForm
 
         '2007 nov 9 change for deposit
         If newflag = False Then
-            ' Editing an unpassed deposit sale whose stored column 26 is "Y" skips the stock
-            ' reversal and history delete and goes straight to replacing the lines.
-            If (isDeposit = True And sqlstr = "Y" And isPassedDeposit = False) Then GoTo doneupdate
+            ' Saving a deposit sale that is stored as not yet completed (its lines are not in
+            ' stock) skips the stock reversal and history delete and goes straight to replacing
+            ' the lines.
+            If (isDeposit = True And sqlstr = "Y" And storedCompleted <> "Y") Then GoTo doneupdate
         End If
 
         'remove back the stock qty

@@ -180,6 +180,7 @@ Public Class InvoiceTests
         Assert.Empty(Messages)
         Assert.Equal({"Y 30 N " & Format(Today, "yyyyMMdd")}, Rows("SELECT deposit, deposit_amt1, deposit_completed, DATE_FORMAT(deposit_date, '%Y%m%d') FROM invd1"))
         Assert.Empty(Rows("SELECT prd_code FROM inv_his"))
+        Assert.Equal({"50"}, Rows("SELECT qty FROM stock_qty WHERE prd_code = 'P002'"))
         ' The next business day the rest is paid (EPS, F3) and the invoice completes.
         Ui.CloseAll()
         todate1 = Today.AddDays(1)
@@ -188,11 +189,13 @@ Public Class InvoiceTests
         Assert.Equal("45.00", Ui.Get(Function() f.TextBox6.Text))
         Ui.Run(Sub() f.TextBox10.Focus())
         Press(Keys.F3)
+        Assert.Equal("易辦事", Ui.Get(Function() f.Label10a.Text))
         Type("45")
         Press(Keys.F12, 2000)
         Assert.Empty(Messages)
         Assert.Equal({"Y Y CASH 30 EPS 45"}, Rows("SELECT deposit, deposit_completed, payment_code1, payment_receipt1, payment_code2, payment_receipt2 FROM invd1"))
         Assert.Equal({"600201 P002 3"}, Rows("SELECT trn_type, prd_code, prd_qty FROM inv_his"))
+        Assert.Equal({"47"}, Rows("SELECT qty FROM stock_qty WHERE prd_code = 'P002'"))
     End Sub
 
     <Fact>
