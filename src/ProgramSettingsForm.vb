@@ -781,7 +781,6 @@ err_rtn:
             ' Moving straight down one row onto a row with no pgmid jumps to the password column.
             If crow = lastrow + 1 And ccol = lastcol Then
                 If ccol = 4 Then
-                    Exit Sub
                 End If
                 If IsDBNull(DataGrid1.Item(DataGrid1.CurrentCell)) Then
                     Me.DataGrid1.CurrentCell = New DataGridCell(crow, 4)

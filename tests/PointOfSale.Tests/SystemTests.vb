@@ -42,20 +42,25 @@ Public Class SystemTests
     Public Sub ProgramPasswordMarksSaved()
         TestDb.Start()
         Dim f = ProgramMenu.OpenProgram(Of ProgramSettingsForm)("sm002")
-        Dim dp003 = GridRow(f.DataGrid1, "dp003"), ms004 = GridRow(f.DataGrid1, "ms004")
+        Dim dp003 = GridRow(f.DataGrid1, "dp003"), ms004 = GridRow(f.DataGrid1, "ms004"), ms005 = GridRow(f.DataGrid1, "ms005")
         Assert.Equal("Y", Ui.Get(Function() f.DataGrid1.Item(ms004, 4)))
+        Assert.Equal(ms004 + 1, ms005)
+        ' A wrong letter in the row just below an edited one (Down in the same column) is refused too.
         Ui.Run(Sub()
                    f.DataGrid1.CurrentCell = New DataGridCell(dp003, 4)
                    f.DataGrid1.Item(dp003, 4) = "y"
                    f.DataGrid1.CurrentCell = New DataGridCell(ms004, 4)
                    f.DataGrid1.Item(ms004, 4) = "N"
-                   f.save_butt.PerformClick()
+                   f.DataGrid1.CurrentCell = New DataGridCell(ms005, 4)
+                   f.DataGrid1.Item(ms005, 4) = "X"
                End Sub)
+        Assert.Equal({"必須是 Y/N"}, Messages)
+        Ui.Run(Sub() f.save_butt.PerformClick())
         Assert.Equal("公司編號: 001 已經儲存", Ui.Get(Function() f.status.Text))
         Assert.Equal("1", Access("SELECT grade FROM pgmid WHERE pgmid = 'dp003'").Rows(0).Item(0))
         Assert.Equal("0", Access("SELECT grade FROM pgmid WHERE pgmid = 'ms004'").Rows(0).Item(0))
         Assert.Equal("1", Access("SELECT grade FROM pgmid WHERE pgmid = 'ms001'").Rows(0).Item(0))
-        Assert.Empty(Messages)
+        Assert.Equal("1", Access("SELECT grade FROM pgmid WHERE pgmid = 'ms005'").Rows(0).Item(0))
     End Sub
 
     <Fact>
