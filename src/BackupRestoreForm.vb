@@ -109,11 +109,18 @@ Partial Public Class BackupRestoreForm
 
         status.Text = ""
         ff = FreeFile()
-        FileOpen(ff, dbPath1 & "backup.txt", OpenMode.Input)
         ' Only the first line of backup.txt is read, so restore always offers the date of the last
-        ' backup written here. This throws if no backup has been recorded yet.
-        restoredate = LineInput(ff)
-        FileClose(ff)
+        ' backup written here. Nothing is restored if no backup has been recorded yet.
+        Try
+            FileOpen(ff, dbPath1 & "backup.txt", OpenMode.Input)
+            Try
+                restoredate = LineInput(ff)
+            Finally
+                FileClose(ff)
+            End Try
+        Catch ex As Exception
+            Exit Sub
+        End Try
         Beep()
         Beep()
         msgresult = MsgBox("是否要 Restore  " & restoredate & "  的資料 ?! ", MsgBoxStyle.YesNo, "Restore")
@@ -130,11 +137,13 @@ Partial Public Class BackupRestoreForm
         mysql1 = "copy restore.txt + " & BackupPath & "posbackup%1.sql " & BackupPath & "posrestore.sql "
         PrintLine(ff, mysql1)
         mysql1 = "mysql " & BackupString1
-        mysql1 = mysql1 & " < " & BackupPath & "posrestore.sql "
+        ' A failing mysql leaves restoreerr.txt behind.
+        mysql1 = mysql1 & " < " & BackupPath & "posrestore.sql || echo error> restoreerr.txt"
         PrintLine(ff, mysql1)
         mysql1 = "pause"
         PrintLine(ff, mysql1)
         FileClose(ff)
+        If Dir(dbPath1 & "restoreerr.txt") <> "" Then Kill(dbPath1 & "restoreerr.txt")
 
         ' With Wait set to True, Shell blocks until the batch exits, and the batch ends with
         ' pause, so the form stays busy until that window is dismissed. The date becomes %1 in the
@@ -149,9 +158,9 @@ Partial Public Class BackupRestoreForm
         isDelTable = False
         isCreateTable = False
 
-        ' Shell returns 0 whenever the waited batch finished, so this shows success even if mysql
-        ' reported errors.
-        If X = 0 Then
+        ' Shell returns 0 whenever the waited batch finished, so success is shown only when mysql
+        ' left no restoreerr.txt.
+        If X = 0 And Dir(dbPath1 & "restoreerr.txt") = "" Then
             status.Text = "Restore " & restoredate & "  的資料, 已經完成 !!!"
         End If
     End Sub
