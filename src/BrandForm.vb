@@ -404,14 +404,13 @@ Public Class BrandForm
         If seldbopenrst4 = 0 Then       '開啟資料檔成功
             status.Text = "品牌編號: " & textboxes(0).Text & " 已經儲存"
             ' After a successful save, Sortkey holds the saved code. Since newflag is cleared
-            ' below, a second save is treated as an edit of that code.
+            ' here, a second save is treated as an edit of that code.
             Sortkey = TextBox0.Text
+            newflag = False
         End If
 
 Exit_Save:
         Me.new_butt.Enabled = True
-        ' Every exit, including a refused save, ends new-record mode.
-        newflag = False
         Exit Sub
 
 Err_Handler:
@@ -456,11 +455,17 @@ Err_Handler:
         sqlstr1 = "delete from brand where brand_code = @brand_code "
         sqlComm = New MySqlCommand(sqlstr1, mysqlconn)
         sqlComm.Parameters.AddWithValue("@brand_code", delcode)
-        sqlComm.Connection.Open()
+        Try
+            sqlComm.Connection.Open()
 
-        i = sqlComm.ExecuteNonQuery()
-
-        mysqlconn.Close()
+            i = sqlComm.ExecuteNonQuery()
+        Catch ex As MySqlException
+            writeerrlog(Me.Name, ex.Message & " " & delcode & "-delete-")
+            MsgBox(ex.Message & " " & delcode)
+            Exit Sub
+        Finally
+            mysqlconn.Close()
+        End Try
         new_butt.Enabled = True
         save_butt.Enabled = False
         del_butt.Enabled = False
@@ -600,7 +605,7 @@ Err_Handler:
                 End If
                 ' A code with a space is rejected. texterr makes the Validating handler cancel and
                 ' keep focus.
-                If textboxes(0).Text.IndexOf(" ") > 0 Then
+                If textboxes(0).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("品牌編號: " & textboxes(0).Text & " 不能有空白存在")
