@@ -452,9 +452,16 @@ err1:
         delcom = New MySql.Data.MySqlClient.MySqlCommand(delsqlstr, delcn)
         ' The delete is keyed on the code in the box, not on Sortkey.
         delcom.Parameters.AddWithValue("@category_code", textbox(0).Text)
-        delcom.Connection.Open()
-        delok = delcom.ExecuteNonQuery()
-        delcn.Close()
+        Try
+            delcom.Connection.Open()
+            delok = delcom.ExecuteNonQuery()
+        Catch ex As Exception
+            writeerrlog(Me.Name, ex.Message & " " & textbox(0).Text & "-del-")
+            MsgBox(ex.Message & " " & textbox(0).Text & "-")
+            Exit Sub
+        Finally
+            delcn.Close()
+        End Try
 
         Me.new_butt.Enabled = True
         Me.save_butt.Enabled = False
@@ -586,7 +593,7 @@ err1:
                 If Me.textbox(0).Text = "" Then
                     Exit Select
                 End If
-                If textbox(0).Text.IndexOf(" ") > 0 Then
+                If textbox(0).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("種類編號: " & textbox(0).Text & " 不能有空白存在")
