@@ -46,6 +46,7 @@ Partial Public Class ComboBoxForm
         Dim install_pos_preview As Boolean
         install_pos_preview = False
         imax = Printing.PrinterSettings.InstalledPrinters.Count - 1
+        ReDim printerName(imax)
         For i = 0 To imax
             printerName(i) = Printing.PrinterSettings.InstalledPrinters.Item(i)
             If printerName(i) = "Pos Preview" Then
@@ -277,6 +278,10 @@ Partial Public Class ComboBoxForm
 
         ' "*" skips the date range; a blank end date limits the range to the start date alone.
         If textbox(4).Text <> "*" Then
+            If Not IsDate(textbox(4).Text) OrElse (textbox(5).Text <> "" AndAlso Not IsDate(textbox(5).Text)) Then
+                MsgBox("日期錯誤, 請再輸入 !!", MsgBoxStyle.Exclamation)
+                GoTo exitsub1
+            End If
             bkinvdate = CDate(textbox(4).Text)
             If textbox(5).Text = "" Then
                 akinvdate = bkinvdate
@@ -323,8 +328,8 @@ Partial Public Class ComboBoxForm
         End If
         If textbox(4).Text <> "*" Then
             sqlstr1 = sqlstr1 & " and "
-            sqlstr1 = sqlstr1 & " inv_date >= '" & bkinvdate & "'" &
-                                " and inv_date <= '" & akinvdate & "' "
+            sqlstr1 = sqlstr1 & " inv_date >= '" & bkinvdate.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'" &
+                                " and inv_date <= '" & akinvdate.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' "
         End If
 
         If bkcategory <> "*" Then
@@ -336,7 +341,7 @@ Partial Public Class ComboBoxForm
         ' The fixed filter always applies: this shop, dates before todate1 and the one transaction
         ' type. Every optional condition above starts with " and " so it can follow this where
         ' clause.
-        sqlstr1 = " where shop = '" & shopno & "'" & " and inv_date < '" & todate1 & "' and trn_type = '" & "600201" & "' " & sqlstr1
+        sqlstr1 = " where shop = '" & shopno & "'" & " and inv_date < '" & todate1.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and trn_type = '" & "600201" & "' " & sqlstr1
         sqlstr1 = "SELECT * FROM inv_his " & sqlstr1 & " order by inv_date, shop, inv_no, row_seq "
         Call opensqldbase(sqlstr1, ReportTable, dbopenrst1)      '開啟 SQL databases Function , 是共用Public Function
         ' dbopenrst1 = 0 is taken as no matching rows.
@@ -395,6 +400,11 @@ Partial Public Class ComboBoxForm
             End
         End If
 exitsub1:
+        If toexcel = True AndAlso xlObj IsNot Nothing Then
+            xlObj.DisplayAlerts = False
+            xlObj.quit()
+            xlObj = Nothing
+        End If
         Me.Cursor = Cursors.Default
         Exit Sub
 errprocess:
@@ -524,6 +534,8 @@ errprocess:
                 e.HasMorePages = True   ' Check for more pages
             End If
         End If
+        standard_Font.Dispose()
+        low_Font.Dispose()
     End Sub
 
     Private Sub PrintPreviewDialog1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintPreviewDialog1.GotFocus

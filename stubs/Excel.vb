@@ -11,6 +11,7 @@ Imports System.Text
 <ProgId("Excel.Application")>
 Public Class ExcelApplication
     Public ReadOnly Property Workbooks As New ExcelWorkbooks
+    Public Property DisplayAlerts As Boolean = True
 
     Public Sub Quit()
     End Sub
