@@ -310,7 +310,7 @@ Public Class DailyCloseForm
 
                 ' For an invoice from an earlier day, its inv_his rows of type 600201 are moved to
                 ' the close day as well.
-                If (DateDiff(DateInterval.Day, datatable1.Rows(k)(4), tempdate) > 0) Then
+                If posting = True AndAlso (DateDiff(DateInterval.Day, datatable1.Rows(k)(4), tempdate) > 0) Then
 
                     dbTable97.Clear()
                     Dim selstring97 As String
@@ -537,9 +537,10 @@ Public Class DailyCloseForm
 
         selstring1 = "SELECT * FROM invd1 where shop = '" & shopno & "' order by inv_no "
         ' This one save writes both the dates set above and the rows deleted while posting. It
-        ' also runs in preview, so the re-dated invd1 rows and the inv_his rows saved at 441 are
-        ' written even without posting.
-        Call savesqldbase(selstring1, datatable1, save1)
+        ' runs only when posting.
+        If posting = True Then
+            Call savesqldbase(selstring1, datatable1, save1)
+        End If
         If posting = True Then
             dbTable94.Clear()
             Dim selstring94 As String
@@ -685,9 +686,12 @@ Public Class DailyCloseForm
             Call savesqldbase(selstring96, dbTable96, save96)
         End If
         If posting = True Then
-            ' Leaving here skips the Kill below, so updating.txt is left in place.
+            ' Leaving here skips the report, so updating.txt, the cursor and the exit button are reset first.
             If PrintDocument1.PrinterSettings.IsValid = False Then
                 MsgBox("沒有設定印表機")
+                Kill(dbPath1 & "updating.txt")
+                Me.Cursor = Cursors.Default
+                exit_butt.Enabled = True
                 Exit Sub
             End If
 
@@ -934,7 +938,7 @@ errprocess:
         Beep()
         ' The first error retries the failing statement once after 200 ms. Errors 75 (path/file
         ' access) and 52 (bad file name or number) reset the counter, tell the user and retry. Any
-        ' other error is logged and the next statement runs.
+        ' other error is logged. While posting the post then stops, otherwise the next statement runs.
         count3 = count3 + 1
         Sleep(200)
         If count3 <= 1 Then
@@ -947,6 +951,12 @@ errprocess:
             Resume
         End If
         writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number))
+        If posting = True Then
+            Me.Cursor = Cursors.Default
+            exit_butt.Enabled = True
+            MsgBox(Err.Number & " " & ErrorToString(Err.Number), MsgBoxStyle.Critical)
+            Exit Sub
+        End If
         Resume Next
     End Sub
     Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
@@ -993,6 +1003,7 @@ errprocess:
         Dim prstring As String
         Dim prfont As Font = New Font("細明體", 9)
         Dim prfontbold As Font = New Font("細明體", 9, FontStyle.Underline)
+        Dim prformat As StringFormat = New StringFormat
         Dim prfont1 As Font
         prfont1 = prfont   '20180314 'print small letter
         colum1 = e.MarginBounds.Left
@@ -1011,8 +1022,11 @@ errprocess:
         For lineno = 1 To print1.linemax
             prstring = print1.prline(lineno + (print1.pageno - 1) * print1.linemax)
             lineY = colum2 + lineno * prfont1.GetHeight(e.Graphics)
-            e.Graphics.DrawString(prstring, prfont1, System.Drawing.Brushes.Black, colum1, lineY, New StringFormat)
+            e.Graphics.DrawString(prstring, prfont1, System.Drawing.Brushes.Black, colum1, lineY, prformat)
         Next lineno
+        prformat.Dispose()
+        prfont.Dispose()
+        prfontbold.Dispose()
         If print1.papernotype = 0 Then
             If print1.pageno >= print1.pagemax Then
                 e.HasMorePages = False
