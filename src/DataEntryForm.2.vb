@@ -16,7 +16,7 @@ Partial Public Class DataEntryForm
     ''' </summary>
     Private Sub or504_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim i, j As Integer
-        Dim prnname(20) As String
+        Dim prnname(System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count) As String
         Dim havepreview As Boolean
         Me.Cursor = System.Windows.Forms.Cursors.Default
         seldt1.Clear()
@@ -264,9 +264,8 @@ Partial Public Class DataEntryForm
             End If
             If Not (textbox(4).Text = "*") Then
                 _sqlText = _sqlText & " and "
-                ' The dates are turned into text with the current culture's short date format
-                ' before going into the SQL.
-                _sqlText = _sqlText & " inv_date >= '" & CType(inv_date1, String) & "' and inv_date <= '" & CType(inv_date2, String) & "' "
+                ' The dates are turned into year-first text before going into the SQL.
+                _sqlText = _sqlText & " inv_date >= '" & inv_date1.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' and inv_date <= '" & inv_date2.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' "
             End If
             If Not (category1 = "*") Then
                 _sqlText = _sqlText & " and "
@@ -275,7 +274,7 @@ Partial Public Class DataEntryForm
             ' Each optional filter above starts with " and ", so it can follow this fixed clause.
             ' Rows are limited to this shop, to trn_type 600201 and to dates strictly before
             ' todate1.
-            _sqlText = " where shop = '" & shopno & "' and inv_date < '" & CType(todate1, String) & "' and trn_type = '600201' " & _sqlText
+            _sqlText = " where shop = '" & shopno & "' and inv_date < '" & todate1.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' and trn_type = '600201' " & _sqlText
             If selqty = True Then
                 ' Rows are grouped per product and ranked by total quantity or by total amount,
                 ' highest first.
@@ -355,6 +354,11 @@ err1:
             Resume
         End If
         Call writeerrlog(Me.Name, CStr(Err.Number) & " " & ErrorToString(Err.Number))
+        ' A value that cannot be converted stops the run, so no report is made from it.
+        If Err.Number = 13 Or Err.Number = 6 Then
+            MsgBox(CStr(Err.Number) & " " & ErrorToString(Err.Number), MsgBoxStyle.Critical)
+            Resume Lab1
+        End If
         ' Any other error is logged and the failing statement is skipped, so the report may go on
         ' with partial data.
         Resume Next
@@ -444,6 +448,8 @@ err1:
                 e.HasMorePages = True
             End If
         End If
+        pf10.Dispose()
+        pf10u.Dispose()
     End Sub
 
 
