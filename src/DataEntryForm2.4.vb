@@ -422,7 +422,7 @@ Partial Public Class DataEntryForm2
         ' textleave is set before the text box is updated, so the picked date is treated like a
         ' finished entry.
         textleave = True
-        textbox(4).Text = hldate
+        textbox(4).Text = date1.Formatdate2(hldate)
     End Sub
 
     Private Sub DateTimePicker5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPress
@@ -434,7 +434,7 @@ Partial Public Class DataEntryForm2
         hldate = DateTimePicker5.Value
         date1.FormatDate(hldate)
         textleave = True
-        textbox(5).Text = hldate
+        textbox(5).Text = date1.Formatdate2(hldate)
     End Sub
     ''' <summary>
     ''' Every handler sets texti first, because the shared routines index textbox() and ComboBox()
