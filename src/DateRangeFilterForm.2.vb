@@ -47,7 +47,7 @@ Partial Public Class DateRangeFilterForm
         RadioBut_print13.Checked = True
 
         Dim i, unh As Integer
-        Dim myprts(20) As String
+        Dim myprts(PrinterSettings.InstalledPrinters.Count) As String
 
         ' Without a valid default printer, OK is disabled.
         If Not (PrintDocument1.PrinterSettings.IsValid) Then
@@ -290,6 +290,10 @@ Partial Public Class DateRangeFilterForm
         End If
 
         If textbox(4).Text <> "*" Then
+            If Not IsDate(textbox(4).Text) OrElse (textbox(5).Text <> "" AndAlso Not IsDate(textbox(5).Text)) Then
+                MsgBox("日期錯誤, 請再輸入 !!", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)
+                GoTo exit1
+            End If
             st_date = CDate(textbox(4).Text)
             If textbox(5).Text = "" Then
                 ed_date = st_date
@@ -337,7 +341,7 @@ Partial Public Class DateRangeFilterForm
 
         If textbox(4).Text <> "*" Then
             sqlstr1 = sqlstr1 + " and "
-            sqlstr1 = sqlstr1 & " inv_date >= '" & CStr(st_date) & "' and inv_date <= '" & CStr(ed_date) & "' "
+            sqlstr1 = sqlstr1 & " inv_date >= '" & st_date.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' and inv_date <= '" & ed_date.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' "
         End If
 
 
@@ -349,7 +353,7 @@ Partial Public Class DateRangeFilterForm
         ' The optional filters above each start with " and ", so they must come after this base
         ' clause. Rows are limited to the current shop, to inv_date before todate1 and to trn_type
         ' '600201', whatever the user picks.
-        sqlstr1 = " where shop = '" & shopno & "' and inv_date < '" & CStr(todate1) & "' and trn_type = '600201' " & sqlstr1
+        sqlstr1 = " where shop = '" & shopno & "' and inv_date < '" & todate1.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' and trn_type = '600201' " & sqlstr1
         sqlstr1 = "SELECT * FROM inv_his " & sqlstr1 & " order by inv_date, shop, inv_no, row_seq "
 
 
@@ -403,6 +407,11 @@ Partial Public Class DateRangeFilterForm
 
 exit1:
         Me.Cursor = Cursors.Default
+        If toexcel = True AndAlso xlObj IsNot Nothing Then
+            xlObj.DisplayAlerts = False
+            xlObj.quit()
+            xlObj = Nothing
+        End If
 
         Exit Sub
 
@@ -522,6 +531,9 @@ err_Renamed:
                 e.HasMorePages = True
             End If
         End If
+
+        printFont.Dispose()
+        pntFont2.Dispose()
 
     End Sub
 
