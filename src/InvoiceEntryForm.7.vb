@@ -134,7 +134,7 @@ errhandle:
 			t_pay1 = CDbl(textbox(8).Text)
 			' A zero rate means the tender amount is used without conversion.
 			If payexchangerate1 <> 0 Then
-				t_pay1 = Int(t_pay1 * payexchangerate1 / _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+				t_pay1 = Int(t_pay1 * payexchangerate1 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
 			End If
 			t_pay2 = t_pay1
 			remaindamt1 = remaindamt1 - t_pay1
@@ -145,7 +145,7 @@ errhandle:
 		If textbox(10).Text <> "" Then
 			t_pay1 = CDbl(textbox(11).Text)
 			If payexchangerate2 <> 0 Then
-				t_pay1 = Int(t_pay1 * payexchangerate2 / _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+				t_pay1 = Int(t_pay1 * payexchangerate2 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
 			End If
 			t_pay2 = t_pay2 + t_pay1
 			remaindamt1 = remaindamt1 - t_pay1
@@ -155,7 +155,7 @@ errhandle:
 		If textbox(13).Text <> "" Then
 			t_pay1 = CDbl(textbox(14).Text)
 			If payexchangerate3 <> 0 Then
-				t_pay1 = Int(t_pay1 * payexchangerate3 / _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+				t_pay1 = Int(t_pay1 * payexchangerate3 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
 			End If
 			t_pay2 = t_pay2 + t_pay1
 			remaindamt1 = remaindamt1 - t_pay1
@@ -245,6 +245,10 @@ errhandle:
 					EnterCellTxt = False
 					DataGrid1(i2, 0) = i2 + 1
 				End If
+			End If
+			If myGridTable.Rows.Count - 1 < Gridmaxrow Then
+				Gridmaxrow = myGridTable.Rows.Count - 1
+				i = i - 1
 			End If
 		Next
 		' Done after the loop so the row indices used above stay valid while rows are only marked.
