@@ -59,20 +59,28 @@ Partial Public Class InvoiceEntryForm
         y = PrintDocument1.DefaultPageSettings.Margins.Top
         ' Dir returns an empty string when the file is missing, so the logo is drawn only if it
         ' exists.
-        If Dir(Init1.dbPath1 + "invlogo.jpg") <> "" Then e.Graphics.DrawImage(System.Drawing.Image.FromFile(Init1.dbPath1 + "invlogo.jpg"), x + 100, y + 5)
+        If Dir(Init1.dbPath1 + "invlogo.jpg") <> "" Then
+            Using logo As System.Drawing.Image = System.Drawing.Image.FromFile(Init1.dbPath1 + "invlogo.jpg")
+                e.Graphics.DrawImage(logo, x + 100, y + 5)
+            End Using
+        End If
         ' A double layout uses two page numbers per printed sheet.
         If print1.papernotype = 0 Then
             print1.pageno = print1.pageno + 1
         Else
             print1.pageno = print1.pageno + 2
         End If
+        Dim lineFormat As New StringFormat
         For i = 1 To print1.linemax
             ' Page n reads buffer lines (n - 1) * linemax + 1 to n * linemax. With linemax 999,
             ' page 2 reads 1000 to 1998.
             txtline = print1.prline(i + (print1.pageno - 1) * print1.linemax)
             yrec = y + i * newFont1.GetHeight(e.Graphics)
-            e.Graphics.DrawString(txtline, newFont1, Brushes.Black, x, yrec, New StringFormat)
+            e.Graphics.DrawString(txtline, newFont1, Brushes.Black, x, yrec, lineFormat)
         Next
+        lineFormat.Dispose()
+        newFont1.Dispose()
+        newFont2.Dispose()
 
         If print1.papernotype = 0 Then
             If print1.pageno >= print1.pagemax Then
