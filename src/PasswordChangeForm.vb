@@ -299,7 +299,7 @@ On_Err1:
             textboxes(2).Focus()
             Exit Sub
         End If
-        If textboxes(3).Text <> textboxes(4).Text Then
+        If textboxes(3).Text = "" OrElse textboxes(3).Text <> textboxes(4).Text Then
             MsgBox("使用者 新密碼 未能確認")
             textboxes(3).Select(0, textboxes(3).Text.Length)
             textboxes(3).Focus()
