@@ -86,7 +86,7 @@ Module print1
         End If
 
         FileOpen(j, dbPath1 & "txt\" & Trim(pgm), OpenMode.Append, OpenAccess.Default, OpenShare.Default, -1)
-        For i = 1 To linectr
+        For i = 1 To Math.Min(linectr, prlinemax)
             PrintLine(j, prline(i))
         Next
         FileClose(j)
@@ -147,8 +147,8 @@ Module print1
             End If
         Next
         ' Space rounds the half to even. For example, width 110 and 15 columns gives 47.5, which
-        ' becomes 48. Text wider than pagewidth gives a negative count, and Space raises an error.
-        Str1 = Space((pagewidth - CharCtr) / 2) & Str1
+        ' becomes 48. Text wider than pagewidth gets no leading spaces.
+        Str1 = Space(Math.Max(0, (pagewidth - CharCtr) / 2)) & Str1
     End Sub
 
     '文字列フォーマット技法
