@@ -209,7 +209,7 @@ Public Class ProgramSettingsForm
         ' Controls are placed from the form's bottom and right edges. SizeChanged repeats this
         ' layout and must be kept in step with it.
         Me.status.Top = Me.Height - 60
-        Me.status.Left = Me.Left
+        Me.status.Left = 0
         Me.status.Width = Me.Width
         Me.new_butt.Top = Me.Height - 120
         Me.new_butt.Left = 50
@@ -233,7 +233,7 @@ Public Class ProgramSettingsForm
     Private Sub ProgramSettingsForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         If testPgmLogicOn Then testPgmLogic = testPgmLogic & "from_sizechanged | "
         Me.status.Top = Me.Height - 60
-        Me.status.Left = Me.Left
+        Me.status.Left = 0
         Me.status.Width = Me.Width
         Me.new_butt.Top = Me.Height - 120
         Me.new_butt.Left = 50
