@@ -202,8 +202,8 @@ Partial Public Class PurchaseForm
                     lookup2 = FormatString(lookup2, "L10")
                     lookup1 = lookup1 + "  " + lookup2
                     tempdate = seldt1.Rows(cnt)(4)
-                    Formatdate2(tempdate)
-                    lookup2 = FormatString(CStr(tempdate), "L10")
+                    lookup2 = Formatdate2(tempdate)
+                    lookup2 = FormatString(lookup2, "L10")
                     lookup1 = lookup1 + "  " + lookup2
                     lookup2 = seldt1.Rows(cnt)(9)
                     ' For example 12345.5 shows as 12,345.50.
@@ -230,7 +230,7 @@ Partial Public Class PurchaseForm
                 ComboBox(texti).Items.Clear() ' always place it at the top of the window
                 For cnt = 0 To selmaxrow4
                     lookup1 = FormatString(CStr(seldt4.Rows(cnt)(0)), "L10") ' disc code
-                    If Not IsDBNull(seldt4.Rows(cnt)) Then
+                    If Not IsDBNull(seldt4.Rows(cnt)(3)) Then
                         lookup2 = seldt4.Rows(cnt)(3) ' disc code with description
                         lookup2 = FormatString(lookup2, "L40")
                         lookup1 = lookup1 + " " + lookup2
@@ -244,7 +244,7 @@ Partial Public Class PurchaseForm
                 ComboBox(texti).Items.Clear() ' always place it at the top of the window
                 For cnt = 0 To selmaxrow7
                     lookup1 = FormatString(CStr(seldt7.Rows(cnt)(0)), "L10") ' supplier code
-                    If Not IsDBNull(seldt7.Rows(cnt)) Then
+                    If Not IsDBNull(seldt7.Rows(cnt)(3)) Then
                         lookup2 = seldt7.Rows(cnt)(3)
                         lookup2 = FormatString(lookup2, "L40")
                         lookup1 = lookup1 + " " + lookup2
