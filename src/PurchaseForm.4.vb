@@ -135,6 +135,8 @@ Partial Public Class PurchaseForm
                                 bpos = tmpcval.IndexOf("+")
                                 barcodeqty = CInt(tmpcval.Substring(0, bpos))
                                 tmpcval = tmpcval.Substring(bpos + 1)
+                                e.ProposedValue = tmpcval
+                                cval = e.ProposedValue
                             End If
                             If ProgramRoutines.CheckBarCode(tmpcval, skubarcodeqty) = True Then
                                 e.ProposedValue = tmpcval
@@ -415,6 +417,10 @@ err_Renamed:
                 End If
             End If
 next_row:
+        If myGridTable.Rows.Count - 1 < Gridmaxrow Then
+            Gridmaxrow = myGridTable.Rows.Count - 1
+            crow = crow - 1
+        End If
         Next
         ' Removes the rows marked Deleted, so positions match the grid again.
         myGridTable.AcceptChanges()
