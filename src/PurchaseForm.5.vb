@@ -233,6 +233,9 @@ ErrSub:
         Me.Cursor = Cursors.Default
         Exit Sub
 errexit:
+        writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number))
+        printingno1 = 0
+        Me.Cursor = Cursors.Default
         Exit Sub
 
     End Sub
@@ -323,6 +326,8 @@ errexit:
                 e.HasMorePages = True
             End If
         End If
+        font1.Dispose()
+        font2.Dispose()
 
     End Sub
 
