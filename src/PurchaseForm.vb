@@ -167,6 +167,10 @@ Partial Public Class PurchaseForm
         dt1.Rows(0).Item(15) = ""
         tablesql = "SELECT * FROM purchd1 where shop = '" & shopno & "' and purch_no = '" & SqlLiteralText(textbox(0).Text) & "' order by shop, purch_no "
         savesqldbase(tablesql, dt1, savedbcommandrst1)
+        If savedbcommandrst1 <> 0 Then
+            MsgBox("購貨編號: " & textbox(0).Text & " 儲存時出現錯誤")
+            GoTo Errorhandle
+        End If
         If newflag Then
             ' Reloads the browse list so the new order is in it. selmaxrow1 is the last index, or
             ' -1 when empty.
@@ -283,11 +287,13 @@ errhand1:
         tablesql = "SELECT * FROM purchd2 where shop = '" & shopno & "' and purch_no = '" & SqlLiteralText(textbox(0).Text) & "' order by shop, purch_no, row_seq "
         savesqldbase(tablesql, dt2, savedbcommandrst2)
         ' The result starts at 1 and only a 0 from savesqldbase counts as saved. The status shows
-        ' only when the header was written.
-        If savedbcommandrst1 = 0 Then
+        ' only when the header and the lines were written.
+        If savedbcommandrst1 = 0 And savedbcommandrst2 = 0 Then
             status.Text = "購貨編號: " & textbox(0).Text & " 已經儲存"
             Sortkey = textbox(0).Text
 
+        Else
+            MsgBox("購貨編號: " & textbox(0).Text & " 儲存時出現錯誤")
         End If
         newflag = False
         new_butt.Enabled = True
@@ -303,7 +309,7 @@ ErrorHandler:
         Beep()
         ' resum_count starts at 0, so the first error retries the failing statement once after 200
         ' ms. Errors 75 and 52 reset the count and retry after the message, so they can repeat
-        ' without limit. Other errors are logged and the save carries on at the next statement.
+        ' without limit. Other errors are logged and the save stops.
         resum_count = resum_count + 1
         Sleep(200)
         If resum_count <= 1 Then Resume
@@ -316,7 +322,7 @@ ErrorHandler:
         End If
         writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-save-")
         MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-")
-        Resume Next
+        Resume Errorhandle
     End Sub
     ''' <summary>
     ''' Backslashes are doubled before the \0 is added, so that escape's backslash is not doubled
