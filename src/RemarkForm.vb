@@ -468,9 +468,16 @@ err1:
 
         cmd = New MySqlCommand(mysqlstr1, myconn1)
         cmd.Parameters.AddWithValue("@code", textbox(0).Text)
-        cmd.Connection.Open()
-        rowsaffected = cmd.ExecuteNonQuery
-        myconn1.Close()
+        Try
+            cmd.Connection.Open()
+            rowsaffected = cmd.ExecuteNonQuery
+        Catch ex As Exception
+            writeerrlog(Me.Name, ex.Message & " " & n & "-del-")
+            MsgBox(ex.Message & " " & n & "-")
+            Exit Sub
+        Finally
+            myconn1.Close()
+        End Try
 
         new_butt.Enabled = True
         save_butt.Enabled = False
@@ -620,7 +627,7 @@ err1:
             Case 0
                 If textbox(0).Text = "" Then
                     Exit Sub
-                ElseIf textbox(0).Text.IndexOf(" ") > 0 Then
+                ElseIf textbox(0).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("備註編號: " & textbox(0).Text & " 不能有空白存在")
