@@ -161,7 +161,12 @@ Public Class ReprintDailyReportForm
             Exit Sub
         End If
 
-        ' Unparsable text raises an error that goes to errhand.
+        ' Unparsable text exits here, so an older tempdate is never reported under it.
+        If Not IsDate(textbox(0).Text) Then
+            post_butt.Enabled = True
+            exit_butt.Enabled = True
+            Exit Sub
+        End If
         tempdate = CDate(textbox(0).Text)
         temptime = Now
         FormatDate(tempdate)
@@ -427,6 +432,7 @@ errhand:
         Dim i As Integer
         Dim prtfont As New System.Drawing.Font("細明體", 9)
         Dim prtfontB As New System.Drawing.Font("細明體", 9, FontStyle.Underline)
+        Dim prtformat As New StringFormat
         Dim prtfontH As Font = prtfont
         Dim prstr As String
         Dim ypos As Single = 0
@@ -449,7 +455,7 @@ errhand:
             prstr = prline(i + (pageno - 1) * CInt(linemax))
             ' i starts at 1, so the first line sits one line height below the top margin.
             ypos = topmargin + (i * prtfontH.GetHeight(ev.Graphics))
-            ev.Graphics.DrawString(prstr, prtfontH, System.Drawing.Brushes.Black, leftmargin, ypos, New StringFormat)
+            ev.Graphics.DrawString(prstr, prtfontH, System.Drawing.Brushes.Black, leftmargin, ypos, prtformat)
         Next
 
         If papernotype = 0 Then
@@ -467,6 +473,9 @@ errhand:
             End If
         End If
 
+        prtformat.Dispose()
+        prtfontB.Dispose()
+        prtfont.Dispose()
     End Sub
 
     Private Sub PrintPreviewDialog1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintPreviewDialog1.GotFocus
