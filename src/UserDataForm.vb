@@ -376,20 +376,21 @@ L10:
             Resume ' retrive again
         End If
         ' Errors 75 and 52 reset the counter, log, show a wait message and retry the same
-        ' statement, so this repeats for as long as the statement keeps failing with one of these
-        ' two numbers.
+        ' statement, so this repeats while the statement keeps failing with one of these two
+        ' numbers, until the user chooses Cancel, which ends the save.
         If Err.Number = 75 Or Err.Number = 52 Then
             savesaveretry = 0
             Call writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-save-")
-            MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-" & vbLf & "檔案更新中,請稍候!!!", 16)
+            If MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-" & vbLf & "檔案更新中,請稍候!!!", MsgBoxStyle.Critical Or MsgBoxStyle.RetryCancel) = MsgBoxResult.Cancel Then
+                Resume L9
+            End If
             Resume
         End If
         Call writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-save-")
         errmsg = {Err.Number, " ", ErrorToString(Err.Number), textbox(0).Text, "-"}
         MsgBox(errmsg(0) & errmsg(1) & errmsg(2) & errmsg(3) & errmsg(4))
-        ' Any other error is logged and shown, then the failing statement is skipped and the save
-        ' carries on with the next one.
-        Resume Next
+        ' Any other error is logged and shown, then the save stops.
+        Resume L9
 
 
     End Sub
@@ -414,9 +415,12 @@ L10:
         deldefcmd = New System.Data.OleDb.OleDbCommand(defcmdtext, deldefcn)
         ' OleDb matches ? placeholders by position, so the parameter name is not used.
         deldefcmd.Parameters.AddWithValue("user_code", textbox(0).Text)
-        deldefcmd.Connection.Open()
-        defdbrec = deldefcmd.ExecuteNonQuery
-        deldefcn.Close()
+        Try
+            deldefcmd.Connection.Open()
+            defdbrec = deldefcmd.ExecuteNonQuery
+        Finally
+            deldefcn.Close()
+        End Try
 
         deldefcnstring1 = "Provider = Microsoft.Jet.OLEDB.4.0;Data Source = " & dbPath1 & "guser.dat;"
         deldefcnstring1 = deldefcnstring1 & "Jet OLEDB:Database Password = " & datapasswd1 & ";"
@@ -569,8 +573,8 @@ L10:
                     Exit Sub
                 End If
 
-                ' Index 0 does not match, so only a space after the first character is rejected.
-                If textbox(0).Text.IndexOf(" ") > 0 Then
+                ' A space anywhere in the code is rejected.
+                If textbox(0).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("使用者編號: " & textbox(0).Text & " 不能有空白存在")
