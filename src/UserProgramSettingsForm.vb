@@ -423,16 +423,25 @@ Partial Public Class UserProgramSettingsForm
         Me.Cursor = Cursors.WaitCursor
         cndir = "Provider = Microsoft.Jet.OLEDB.4.0;Data Source = " & dbPath1 & "guser.dat;"
         cndir = cndir & "Jet OLEDB:Database Password = " & datapasswd1 & ";"
-        ' The user's whole access list is deleted first, then only the rows marked Y are written
-        ' back. A program set to N or left blank ends up with no pgmaccess row at all.
-        cmddir = "delete from pgmaccess where user_code = ? "
+        ' The user's access rows for the programs listed in the grid are deleted first, then only
+        ' the rows marked Y are written back. A program set to N or left blank ends up with no
+        ' pgmaccess row at all.
+        cmddir = "delete from pgmaccess where user_code = ? and pgmid = ? "
         CnData = New OleDb.OleDbConnection(cndir)
         CmdData = New OleDb.OleDbCommand(cmddir, CnData)
         ' OLE DB binds ? markers by position, not by name, so the order of added parameters must
         ' match the markers in cmddir.
         CmdData.Parameters.AddWithValue("user_code", textbox(0).Text)
+        CmdData.Parameters.AddWithValue("pgmid", "")
         CmdData.Connection.Open()
-        RecordsAffected = CmdData.ExecuteNonQuery
+        For row_no = 0 To myGridTable.Rows.Count - 1
+            If myGridTable.Rows(row_no).RowState = DataRowState.Deleted Then
+                CmdData.Parameters(1).Value = Convert.ToString(myGridTable.Rows(row_no).Item(1, DataRowVersion.Original))
+            Else
+                CmdData.Parameters(1).Value = Convert.ToString(myGridTable.Rows(row_no).Item(1))
+            End If
+            RecordsAffected = CmdData.ExecuteNonQuery
+        Next
         CnData.Close()
         ' The select reloads pgmaccess for this user only to get the table's columns. Clear drops
         ' the rows but keeps the schema, so NewRow below has the pgmaccess layout and savemdbdbase

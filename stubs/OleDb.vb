@@ -41,6 +41,19 @@ Namespace Global.System.Data.OleDb
             Inner = New SqliteParameter()
             Inner.Value = value
         End Sub
+
+        Friend Sub New(ByVal parameter As SqliteParameter)
+            Inner = parameter
+        End Sub
+
+        Public Property Value As Object
+            Get
+                Return Inner.Value
+            End Get
+            Set(ByVal newValue As Object)
+                Inner.Value = newValue
+            End Set
+        End Property
     End Class
 
     Public Class OleDbParameterCollection
@@ -49,6 +62,12 @@ Namespace Global.System.Data.OleDb
         Friend Sub New(ByVal command As SqliteCommand)
             cmd = command
         End Sub
+
+        Default Public ReadOnly Property Item(ByVal index As Integer) As OleDbParameter
+            Get
+                Return New OleDbParameter(CType(cmd.Parameters(index), SqliteParameter))
+            End Get
+        End Property
 
         Public Function Add(ByVal value As OleDbParameter) As OleDbParameter
             cmd.Parameters.Add(value.Inner)
