@@ -434,9 +434,16 @@ L1:     Beep()
         command = New MySqlCommand(sqlstr, sqlconnection1)
         ' The code is passed as a parameter, so any characters in it reach MySQL as data.
         command.Parameters.AddWithValue("@vendor_code", textbox(0).Text)
-        command.Connection.Open()
-        numofrec = command.ExecuteNonQuery
-        sqlconnection1.Close()
+        Try
+            command.Connection.Open()
+            numofrec = command.ExecuteNonQuery
+        Catch ex As Exception
+            writeerrlog(Me.Name, ex.Message & " " & item_no & "-delete-")
+            MsgBox(ex.Message & " " & item_no & "-")
+            Exit Sub
+        Finally
+            sqlconnection1.Close()
+        End Try
         new_butt.Enabled = True
         save_butt.Enabled = False
         del_butt.Enabled = False
@@ -547,7 +554,7 @@ L1:     Beep()
                 If textbox(0).Text = "" Then    '供應商編號
                     Exit Sub
                 End If
-                If textbox(0).Text.IndexOf(" ") > 0 Then    '供應商編號
+                If textbox(0).Text.IndexOf(" ") >= 0 Then    '供應商編號
                     texterr = True
                     textleave = False
                     MsgBox("供應商編號: " + textbox(0).Text + " 不能有空白存在")
