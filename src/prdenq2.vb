@@ -286,11 +286,15 @@ Partial Public Class prdenq2
 
         row = DataGrid1.CurrentCell.RowNumber
         colum = DataGrid1.CurrentCell.ColumnNumber
-        text1 = DataGrid1.Item(DataGrid1.CurrentCell)
+        Dim view1 As DataView = TryCast(DataGrid1.DataSource, DataView)
+        If view1 Is Nothing OrElse row < 0 OrElse row >= view1.Count Then
+            Exit Sub
+        End If
+        text1 = DataGrid1.Item(DataGrid1.CurrentCell).ToString()
         ' Column 1 is prd_code in the table style, so the code is copied whichever cell of the row
         ' is selected. The row number follows the displayed order, which the user may have
         ' re-sorted.
-        text1 = Trim(DataGrid1.Item(row, 1))
+        text1 = Trim(DataGrid1.Item(row, 1).ToString())
         ' Data placed on the clipboard with this overload is not kept after the application exits.
         Clipboard.SetDataObject(text1)
     End Sub
