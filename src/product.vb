@@ -451,7 +451,7 @@ L1:     writeerrlog(Me.Name, Err.Number & " " & Err.Description & " " & textbox(
                 If textbox(0).Text = "d" Then textbox(0).Text = ""
                 If textbox(0).Text = "D" Then textbox(0).Text = ""
                 If textbox(0).Text = "" Then Exit Select
-                If textbox(0).Text.IndexOf(" ") > 0 Then
+                If textbox(0).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("產品編號: " & textbox(0).Text & " 不能有空白存在")
