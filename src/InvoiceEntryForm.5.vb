@@ -243,7 +243,7 @@ Partial Public Class InvoiceEntryForm
                 'if it is not nothing, then check if records exists
 
                 'check blank
-                If textbox(0).Text.IndexOf(" ") > 0 Then
+                If textbox(0).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("發票編號: " & textbox(0).Text & " 不能有空白存在")
@@ -294,7 +294,7 @@ Partial Public Class InvoiceEntryForm
                     Exit Sub
                 End If
                 'leave if spaces
-                If textbox(texti).Text.IndexOf(" ") > 0 Then
+                If textbox(texti).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("付款編號: " & textbox(texti).Text & " 不能有空白存在")
@@ -348,7 +348,7 @@ Partial Public Class InvoiceEntryForm
                     Exit Sub
                 End If
                 'leave if spaces
-                If textbox(texti).Text.IndexOf(" ") > 0 Then
+                If textbox(texti).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("付款編號: " & textbox(texti).Text & " 不能有空白存在")
@@ -398,7 +398,7 @@ Partial Public Class InvoiceEntryForm
                     Exit Sub
                 End If
                 'leave if spaces
-                If textbox(texti).Text.IndexOf(" ") > 0 Then
+                If textbox(texti).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("付款編號: " & textbox(texti).Text & " 不能有空白存在")

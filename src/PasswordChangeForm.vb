@@ -484,7 +484,7 @@ On_Err2:
                 If textboxes(0).Text = "" Then
                     Exit Select
                 End If
-                If textboxes(0).Text.IndexOf(" ") > 0 Then
+                If textboxes(0).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("使用者編號: " + textboxes(0).Text + " 不能有空白存在")

@@ -48,9 +48,8 @@ Partial Public Class PurchaseForm
                 If textbox(0).Text = "" Then
                     Exit Sub
                 End If
-                ' Only a space after the first character is rejected here. A leading space is
-                ' ignored by the Trim comparison below.
-                If textbox(0).Text.IndexOf(" ") > 0 Then
+                ' A space anywhere in the number is rejected.
+                If textbox(0).Text.IndexOf(" ") >= 0 Then
                     texterr = True : textleave = False
                     MsgBox("購貨編號: " + textbox(0).Text + " 不能有空白存在")
                     Exit Sub
@@ -102,7 +101,7 @@ Partial Public Class PurchaseForm
                 If textbox(texti).Text = "" Then
                     Exit Sub
                 End If
-                If textbox(texti).Text.IndexOf(" ") > 0 Then
+                If textbox(texti).Text.IndexOf(" ") >= 0 Then
                     texterr = True : textleave = False
                     MsgBox("供應商編號: " + textbox(texti).Text + " 不能有空白存在")
                     Exit Sub

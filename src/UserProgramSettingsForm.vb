@@ -586,7 +586,7 @@ ErrHandler1:
                 Dim i As Integer
                 Dim str1 As String
                 Dim found As Boolean
-                If textbox(0).Text.IndexOf(" ") > 0 Then
+                If textbox(0).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("使用者編號: " & textbox(0).Text & " 不能有空白存在")

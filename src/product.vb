@@ -527,7 +527,7 @@ L1:     writeerrlog(Me.Name, Err.Number & " " & Err.Description & " " & textbox(
                 status.Text = ""
             Case 3
                 If textbox(texti).Text = "" Then Exit Select
-                If textbox(texti).Text.IndexOf(" ") > 0 Then
+                If textbox(texti).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("品牌編號: " & textbox(texti).Text & " 不能有空白存在")
@@ -561,7 +561,7 @@ L1:     writeerrlog(Me.Name, Err.Number & " " & Err.Description & " " & textbox(
                 End If
             Case 4
                 If textbox(texti).Text = "" Then Exit Select
-                If textbox(texti).Text.IndexOf(" ") > 0 Then
+                If textbox(texti).Text.IndexOf(" ") >= 0 Then
                     texterr = True
                     textleave = False
                     MsgBox("產品種?: " & textbox(texti).Text & " 不能有空白存在")
