@@ -42,12 +42,12 @@ Partial Public Class BackupRestoreForm
         ' The status label sits 60 pixels above the form's bottom edge. It is placed again on
         ' every size change because maximizing changes the height.
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
     End Sub
     Private Sub BackupRestoreForm_SizeChanged(ByVal Sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
     End Sub
     Private Sub new_rec()

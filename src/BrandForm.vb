@@ -118,7 +118,7 @@ Public Class BrandForm
         ' Positions are relative to the form size. SizeChanged repeats the same numbers, so change
         ' both together.
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
         new_butt.Top = Me.Height - 120
         new_butt.Left = 50
@@ -151,7 +151,7 @@ Public Class BrandForm
             testPgmLogic &= "from_sizechanged | "
         End If
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
 
         new_butt.Top = Me.Height - 120

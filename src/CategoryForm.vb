@@ -86,7 +86,7 @@ Public Class CategoryForm
         ' These positions are repeated in CategoryForm_SizeChanged. Change both together, or the
         ' layout will differ between first show and resize.
         Me.status.Top = Me.Height - 60
-        Me.status.Left = Me.Left
+        Me.status.Left = 0
         Me.status.Width = Me.Width
 
         Me.new_butt.Top = Me.Height - 120
@@ -122,7 +122,7 @@ Public Class CategoryForm
         End If
 
         Me.status.Top = Me.Height - 60
-        Me.status.Left = Me.Left
+        Me.status.Left = 0
         Me.status.Width = Me.Width
 
         Me.new_butt.Top = Me.Height - 120

@@ -110,7 +110,7 @@ Partial Public Class ComboBoxForm
         Me.Location = New System.Drawing.Point(20, 20)
         Me.WindowState = FormWindowState.Maximized
         Me.status.Top = Me.Height - 60
-        Me.status.Left = Me.Left
+        Me.status.Left = 0
         Me.status.Width = Me.Width
         ok_butt.Top = Me.Height - 120
         ok_butt.Left = 110
@@ -171,7 +171,7 @@ Partial Public Class ComboBoxForm
     ''' </summary>
     Private Sub ComboBoxForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         Me.status.Top = Me.Height - 60
-        Me.status.Left = Me.Left
+        Me.status.Left = 0
         Me.status.Width = Me.Width
         ok_butt.Top = Me.Height - 120
         ok_butt.Left = 110

@@ -72,7 +72,7 @@ Public Class DailyCloseForm
         Me.WindowState = FormWindowState.Maximized '20180314
 
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
 
         post_butt.Top = Me.Height - 120
@@ -88,7 +88,7 @@ Public Class DailyCloseForm
 
     Private Sub or001_SizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
 
         post_butt.Top = Me.Height - 120

@@ -95,7 +95,7 @@ Partial Public Class DataEntryForm
         Me.Location = New Point(20, 20)
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
         ok_butt.Top = Me.Height - 120
         ok_butt.Left = 110
@@ -150,7 +150,7 @@ Partial Public Class DataEntryForm
     ''' </summary>
     Private Sub or504_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
         ok_butt.Top = Me.Height - 120
         ok_butt.Left = 110

@@ -108,7 +108,7 @@ Partial Public Class DataEntryForm2
 
     Private Sub DataEntryForm2_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         Me.status.Top = Me.Height - 60
-        Me.status.Left = Me.Left
+        Me.status.Left = 0
         Me.status.Width = Me.Width
         ok_butt.Top = Me.Height - 120
         ok_butt.Left = 110

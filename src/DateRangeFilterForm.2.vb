@@ -117,7 +117,7 @@ Partial Public Class DateRangeFilterForm
         Me.WindowState = FormWindowState.Maximized
 
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
 
         ok_butt.Top = Me.Height - 120
@@ -182,7 +182,7 @@ Partial Public Class DateRangeFilterForm
     Private Sub or501_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
 
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
 
         ok_butt.Top = Me.Height - 120

@@ -481,7 +481,7 @@ Partial Public Class InvoiceEntryForm
         ' These offsets are repeated in dp001_SizeChanged, so both places must change together.
         Me.Location = New Point(20, 20)
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
 
         new_butt.Top = Me.Height - 120
@@ -562,7 +562,7 @@ Partial Public Class InvoiceEntryForm
         End If
 
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
 
         new_butt.Top = Me.Height - 120

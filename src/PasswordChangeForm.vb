@@ -97,7 +97,7 @@ Public Class PasswordChangeForm
         Me.Location = New Point(20, 20)
         Me.WindowState = FormWindowState.Maximized
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
         new_butt.Top = Me.Height - 120
         new_butt.Left = 50
@@ -131,7 +131,7 @@ Public Class PasswordChangeForm
             testPgmLogic = testPgmLogic & "from_sizechanged | "
         End If
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
         new_butt.Top = Me.Height - 120
         new_butt.Left = 50

@@ -105,7 +105,7 @@ Public Class RemarkForm
 
         ' Same placement as in RemarkForm_SizeChanged; change both together.
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
 
         new_butt.Top = Me.Height - 120
@@ -148,7 +148,7 @@ Public Class RemarkForm
         End If
 
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
 
         new_butt.Top = Me.Height - 120

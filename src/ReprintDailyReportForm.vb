@@ -82,7 +82,7 @@ Public Class ReprintDailyReportForm
         ' Positions follow the form height. SizeChanged repeats them, so changes must be made in
         ' both places.
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
         post_butt.Top = Me.Height - 120
         post_butt.Left = 110
@@ -95,7 +95,7 @@ Public Class ReprintDailyReportForm
 
     Private Sub or001_SizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
         post_butt.Top = Me.Height - 120
         post_butt.Left = 110

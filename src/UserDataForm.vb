@@ -70,7 +70,7 @@ Public Class UserDataForm
 
         ' Layout depends on the form size. UserDataForm_SizeChanged repeats these lines, and both
         ' must change together.
-        status.Top = Me.Height - 60 : status.Left = Me.Left : status.Width = Me.Width
+        status.Top = Me.Height - 60 : status.Left = 0 : status.Width = Me.Width
         new_butt.Top = Me.Height - 120 : new_butt.Left = 50
         save_butt.Top = Me.Height - 120 : save_butt.Left = 200
         del_butt.Top = Me.Height - 120 : del_butt.Left = 350
@@ -95,7 +95,7 @@ Public Class UserDataForm
     Private Sub UserDataForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         'UserDataForm_sizechanged]
         If testPgmLogicOn Then testPgmLogic = testPgmLogic & "from_sizechanged | "
-        status.Top = Me.Height - 60 : status.Left = Me.Left : status.Width = Me.Width
+        status.Top = Me.Height - 60 : status.Left = 0 : status.Width = Me.Width
         new_butt.Top = Me.Height - 120 : new_butt.Left = 50
         save_butt.Top = Me.Height - 120 : save_butt.Left = 200
         del_butt.Top = Me.Height - 120 : del_butt.Left = 350

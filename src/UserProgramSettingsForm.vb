@@ -168,7 +168,7 @@ Partial Public Class UserProgramSettingsForm
         Me.Text = Me.Text & "  - " & shoptext
         Me.Location = New Point(20, 20)
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
         new_butt.Top = Me.Height - 120
         new_butt.Left = 50
@@ -199,7 +199,7 @@ Partial Public Class UserProgramSettingsForm
     Private Sub UserProgramSettingsForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         If testPgmLogicOn Then testPgmLogic += "from_sizechanged | "
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
         new_butt.Top = Me.Height - 120
         new_butt.Left = 50

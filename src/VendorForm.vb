@@ -129,7 +129,7 @@ Public Class VendorForm
         ' the same offsets, and both must change together.
         Me.WindowState = FormWindowState.Maximized
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
         new_butt.Top = Me.Height - 120
         new_butt.Left = 50
@@ -166,7 +166,7 @@ Public Class VendorForm
     Private Sub VendorForm_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         If testPgmLogicOn Then testPgmLogic += "from_sizechanged | "
         status.Top = Me.Height - 60
-        status.Left = Me.Left
+        status.Left = 0
         status.Width = Me.Width
         new_butt.Top = Me.Height - 120
         new_butt.Left = 50
