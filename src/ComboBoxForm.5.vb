@@ -429,9 +429,9 @@ Partial Public Class ComboBoxForm
         date1 = DateTimePicker4.Value
         FormatDate(date1)
         ' Set textleave before writing the textbox, so the TextChanged this write raises is
-        ' treated as a finished entry. The Date is written through an implicit conversion to text.
+        ' treated as a finished entry. The date is written in Formatdate2's layout.
         textleave = True
-        textbox(4).Text = date1
+        textbox(4).Text = Formatdate2(date1)
     End Sub
 
     Private Sub DateTimePicker5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPress
@@ -445,7 +445,7 @@ Partial Public Class ComboBoxForm
         FormatDate(date1)
         ' As with the field 4 picker, textleave is set before the Date is written into textbox 5.
         textleave = True
-        textbox(5).Text = date1
+        textbox(5).Text = Formatdate2(date1)
     End Sub
 
     Private Sub TExtBox0_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox0.DoubleClick

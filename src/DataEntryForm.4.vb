@@ -121,9 +121,7 @@ Partial Public Class DataEntryForm
         ' Set just before the assignment, so the TextChanged that it raises on field 4 sees a date
         ' write.
         textleave = True
-        ' Implicit Date-to-String conversion uses the current culture. It leaves out the time part
-        ' only when the time is exactly midnight.
-        textbox(4).Text = netDate
+        textbox(4).Text = date1.Formatdate2(netDate)
     End Sub
 
     Private Sub DateTimePicker5_KeyPress(ByVal sender As Object, _
@@ -139,9 +137,7 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
         netDate = CType(DateTimePicker5.Value, Date)
         FormatDate(netDate)
         textleave = True
-        ' Same conversion as for field 4: the current culture's format, with the time left out
-        ' only at midnight.
-        textbox(5).Text = netDate
+        textbox(5).Text = date1.Formatdate2(netDate)
     End Sub
 
     ''' <summary>

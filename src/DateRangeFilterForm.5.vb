@@ -214,8 +214,7 @@ Partial Public Class DateRangeFilterForm
 		' Set True before the write so the text box handlers can tell the value came from the
 		' picker.
 		textleave = True
-		' CStr formats the date with the current culture. A midnight time is left out of the text.
-		textbox(4).Text = CStr(setdate)
+		textbox(4).Text = date1.Formatdate2(setdate)
 	End Sub
 	Private Sub DateTimePicker5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPress
 		Dim keyascii As Short = Asc(e.KeyChar)
@@ -227,7 +226,7 @@ Partial Public Class DateRangeFilterForm
 		FormatDate(setdate)
 		textleave = True
 		' The same copy for the end date goes into text box 5.
-		textbox(5).Text = CStr(setdate)
+		textbox(5).Text = date1.Formatdate2(setdate)
 	End Sub
 	''' <summary>
 	''' Each wrapper sets texti before calling the shared routine. Another control's event may have
