@@ -399,12 +399,12 @@ Public Class CategoryForm
         If savedbopenrst = 0 Then
             Me.status.Text = "種類編號: " & textbox(0).Text & " 已經儲存"
             Sortkey = TextBox0.Text
+            newflag = False
         End If
-' Every exit path re-enables New and clears newflag, including a refused save. After that, the key
-' box is validated as an existing code.
+' Every exit path re-enables New. A refused save keeps newflag, so the key box is still validated
+' as a new code.
 exit1:
         Me.new_butt.Enabled = True
-        newflag = False
         Exit Sub
 err1:
         Beep()

@@ -418,15 +418,13 @@ Public Class RemarkForm
             If saveflag = 0 Then
                 status.Text = "備註編號: " & textbox(0).Text & " 已經儲存"
                 Sortkey = TextBox0.Text
+                newflag = False
             End If
 
         End If
 exit_loop:
 
         new_butt.Enabled = True
-        ' Cleared on every path, including a refused new entry, so the screen is back in edit
-        ' mode.
-        newflag = False
 
         Exit Sub
 err1:

@@ -357,13 +357,13 @@ Public Class UserDataForm
         If tempint = 0 Then
             status.Text = "使用者編號: " & textbox(0).Text & " 已經儲存"
             Sortkey = TextBox0.Text
+            newflag = False
         End If
 
-' Reached on success and on both early exits. newflag is cleared on every path, so a second Save
-' after a rejected new code is handled as an edit of an existing code.
+' Reached on success and on both early exits. Only a finished save clears newflag, so a second
+' Save after a rejected new code is still handled as a new code.
 L9:
         new_butt.Enabled = True
-        newflag = False
         Exit Sub
 
 L10:

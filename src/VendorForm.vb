@@ -392,11 +392,11 @@ Public Class VendorForm
         If lodbnor = 0 Then
             status.Text = "供應商編號: " & textbox(0).Text & " 已經儲存"
             Sortkey = TextBox0.Text
+            newflag = False
         End If
-' Refused saves and finished saves both end here. New is enabled again and newflag is cleared, so
-' any later save is handled as an edit.
+' Refused saves and finished saves both end here. New is enabled again; only a finished save clears
+' newflag, so a later save is handled as an edit.
 L0:     new_butt.Enabled = True
-        newflag = False
         Exit Sub
 ' The first failure beeps, waits 200 ms and retries the failing statement once. Error 75 or 52
 ' after that is logged and shown, then retried again with savecount reset, so it repeats until the

@@ -230,8 +230,8 @@ Partial Public Class product
             selmaxrow1 = seldt1.Rows.Count - 1
         End If
         status.Text = "產品編號: " & textbox(0).Text & " 已經儲存"
-L0:     new_butt.Enabled = True
         newflag = False
+L0:     new_butt.Enabled = True
         Exit Sub
 L1:     writeerrlog(Me.Name, Err.Number & " " & Err.Description & " " & textbox(0).Text & "-save-")
         MsgBox(Err.Number & " " & Err.Description & " " & textbox(0).Text & "-")
