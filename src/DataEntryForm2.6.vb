@@ -171,6 +171,10 @@ Partial Public Class DataEntryForm2
         abrand = Trim(textbox(3).Text)
         If abrand = "" Then abrand = bkbrand
         If textbox(4).Text <> "*" Then
+            If Not IsDate(textbox(4).Text) OrElse (textbox(5).Text <> "" AndAlso Not IsDate(textbox(5).Text)) Then
+                MsgBox("日期錯誤, 請再輸入 !!", MsgBoxStyle.Exclamation)
+                GoTo exitsub1
+            End If
             bkinvdate = CDate(textbox(4).Text)
             If textbox(5).Text = "" Then
                 akinvdate = bkinvdate
@@ -196,12 +200,12 @@ Partial Public Class DataEntryForm2
             sqlstr1 = sqlstr1 & " and prd_brand >= '" & MySqlHelper.EscapeString(bkbrand) & "' and prd_brand <= '" & MySqlHelper.EscapeString(abrand) & "' "
         End If
         If textbox(4).Text <> "*" Then
-            sqlstr1 = sqlstr1 & " and inv_date >= '" & bkinvdate & "' and inv_date <= '" & akinvdate & "' "
+            sqlstr1 = sqlstr1 & " and inv_date >= '" & bkinvdate.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and inv_date <= '" & akinvdate.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' "
         End If
         If bkcategory <> "*" Then
             sqlstr1 = sqlstr1 & " and prd_category >= '" & MySqlHelper.EscapeString(bkcategory) & "' and prd_category <= '" & MySqlHelper.EscapeString(akcategory) & "' "
         End If
-        sqlstr1 = " where shop = '" & shopno & "' and inv_date < '" & todate1 & "' and trn_type = '600201' " & sqlstr1
+        sqlstr1 = " where shop = '" & shopno & "' and inv_date < '" & todate1.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and trn_type = '600201' " & sqlstr1
         sqlstr1 = "SELECT * FROM inv_his " & sqlstr1 & " order by inv_date, shop, inv_no, row_seq "
         Call opensqldbase(sqlstr1, _reportTable, dbopenrst1)
         If dbopenrst1 = 0 Then
@@ -245,6 +249,11 @@ Partial Public Class DataEntryForm2
             End
         End If
 exitsub1:
+        If toexcel = True AndAlso xlObj IsNot Nothing Then
+            xlObj.DisplayAlerts = False
+            xlObj.quit()
+            xlObj = Nothing
+        End If
         Me.Cursor = Cursors.Default
         Exit Sub
 errprocess:
@@ -318,6 +327,7 @@ errprocess:
         Else
             e.HasMorePages = Not (pageno >= pagemax Or pageno + 1 >= pagemax)
         End If
+        standard_Font.Dispose()
     End Sub
 
     Private Sub PrintPreviewDialog1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintPreviewDialog1.GotFocus
