@@ -432,9 +432,12 @@ L10:
         deldefcn1 = New System.Data.OleDb.OleDbConnection(deldefcnstring1)
         deldefcmd1 = New System.Data.OleDb.OleDbCommand(defcmdtext, deldefcn1)
         deldefcmd1.Parameters.AddWithValue("user_code", textbox(0).Text)
-        deldefcmd1.Connection.Open()
-        defdbpgm = deldefcmd1.ExecuteNonQuery
-        deldefcn1.Close()
+        Try
+            deldefcmd1.Connection.Open()
+            defdbpgm = deldefcmd1.ExecuteNonQuery
+        Finally
+            deldefcn1.Close()
+        End Try
 
         new_butt.Enabled = True
         save_butt.Enabled = False

@@ -262,47 +262,57 @@ L1:     writeerrlog(Me.Name, Err.Number & " " & Err.Description & " " & textbox(
         Dim updrstr As String = textbox(0).Text
 
         status.Text = ""
-        '   delete
-        'prepare sql statement
-        delconn1 = New MySqlConnection(mysqlconnstring)
-        sqlstr1 = "delete from product where prd_code = @prd_code "
-        delcmd1 = New MySqlCommand(sqlstr1, delconn1)
-        delcmd1.Parameters.AddWithValue("@prd_code", textbox(0).Text)
-        delcmd1.Connection.Open()
-        updcnt1 = delcmd1.ExecuteNonQuery()
-        delconn1.Close()
+        Try
+            '   delete
+            'prepare sql statement
+            delconn1 = New MySqlConnection(mysqlconnstring)
+            sqlstr1 = "delete from product where prd_code = @prd_code "
+            delcmd1 = New MySqlCommand(sqlstr1, delconn1)
+            delcmd1.Parameters.AddWithValue("@prd_code", textbox(0).Text)
+            delcmd1.Connection.Open()
+            updcnt1 = delcmd1.ExecuteNonQuery()
+            delconn1.Close()
 
-        delconn2 = New MySqlConnection(mysqlconnstring)
-        sqlstr2 = "DELETE FROM prd_key where prd_code = @prd_code "
-        delcmd2 = New MySqlCommand(sqlstr2, delconn2)
-        delcmd2.Parameters.AddWithValue("@prd_code", textbox(0).Text)
-        delcmd2.Connection.Open()
-        updcnt2 = delcmd2.ExecuteNonQuery()
-        delconn2.Close()
+            delconn2 = New MySqlConnection(mysqlconnstring)
+            sqlstr2 = "DELETE FROM prd_key where prd_code = @prd_code "
+            delcmd2 = New MySqlCommand(sqlstr2, delconn2)
+            delcmd2.Parameters.AddWithValue("@prd_code", textbox(0).Text)
+            delcmd2.Connection.Open()
+            updcnt2 = delcmd2.ExecuteNonQuery()
+            delconn2.Close()
 
-        delconn3 = New MySqlConnection(mysqlconnstring)
-        sqlstr3 = "DELETE FROM product2 where prd_code = @prd_code "
-        delcmd3 = New MySqlCommand(sqlstr3, delconn3)
-        delcmd3.Parameters.AddWithValue("@prd_code", textbox(0).Text)
-        delcmd3.Connection.Open()
-        updcnt3 = delcmd3.ExecuteNonQuery()
-        delconn3.Close()
+            delconn3 = New MySqlConnection(mysqlconnstring)
+            sqlstr3 = "DELETE FROM product2 where prd_code = @prd_code "
+            delcmd3 = New MySqlCommand(sqlstr3, delconn3)
+            delcmd3.Parameters.AddWithValue("@prd_code", textbox(0).Text)
+            delcmd3.Connection.Open()
+            updcnt3 = delcmd3.ExecuteNonQuery()
+            delconn3.Close()
 
-        delconn4 = New MySqlConnection(mysqlconnstring)
-        sqlstr4 = "DELETE FROM stock_qty where prd_code = @prd_code "
-        delcmd4 = New MySqlCommand(sqlstr4, delconn4)
-        delcmd4.Parameters.AddWithValue("@prd_code", textbox(0).Text)
-        delcmd4.Connection.Open()
-        updcnt4 = delcmd4.ExecuteNonQuery()
-        delconn4.Close()
+            delconn4 = New MySqlConnection(mysqlconnstring)
+            sqlstr4 = "DELETE FROM stock_qty where prd_code = @prd_code "
+            delcmd4 = New MySqlCommand(sqlstr4, delconn4)
+            delcmd4.Parameters.AddWithValue("@prd_code", textbox(0).Text)
+            delcmd4.Connection.Open()
+            updcnt4 = delcmd4.ExecuteNonQuery()
+            delconn4.Close()
 
-        delconn5 = New MySqlConnection(mysqlconnstring)
-        sqlstr5 = "DELETE FROM product4 where prd_code = @prd_code "
-        delcmd5 = New MySqlCommand(sqlstr5, delconn5)
-        delcmd5.Parameters.AddWithValue("@prd_code", textbox(0).Text)
-        delcmd5.Connection.Open()
-        updcnt5 = delcmd5.ExecuteNonQuery()
-        delconn5.Close()
+            delconn5 = New MySqlConnection(mysqlconnstring)
+            sqlstr5 = "DELETE FROM product4 where prd_code = @prd_code "
+            delcmd5 = New MySqlCommand(sqlstr5, delconn5)
+            delcmd5.Parameters.AddWithValue("@prd_code", textbox(0).Text)
+            delcmd5.Connection.Open()
+            updcnt5 = delcmd5.ExecuteNonQuery()
+            delconn5.Close()
+        Catch ex As MySqlException
+            writeerrlog(Me.Name, ex.Message & " " & updrstr & "-delete-")
+            MsgBox(ex.Message & " " & updrstr)
+            Exit Sub
+        Finally
+            For Each delconn As MySqlConnection In {delconn1, delconn2, delconn3, delconn4, delconn5}
+                If delconn IsNot Nothing Then delconn.Close()
+            Next
+        End Try
 
         new_butt.Enabled = True
         save_butt.Enabled = False
