@@ -113,6 +113,28 @@ Public Class DailyCloseTests
     End Sub
 
     <Fact>
+    Public Sub PreviewLeavesTheDatesOfAnEarlierDaysSaleAsTheyAre()
+        Start()
+        Sql("INSERT INTO product (prd_code, prd_desc1, sell_price1) VALUES ('P001', '藍筆', 10)")
+        Sql("INSERT INTO stock_qty (shop, prd_code, qty) VALUES ('01', 'P001', 100)")
+        Invoices("dp001")
+        Type("P001")
+        Type("0")
+        Press(Keys.F2)
+        Type("10")
+        Press(Keys.F12)
+        Ui.Wait(1000)
+        Ui.CloseAll()
+        Sql("UPDATE invd1 SET inv_date = CURDATE() - INTERVAL 1 DAY")
+        Sql("UPDATE inv_his SET inv_date = CURDATE() - INTERVAL 1 DAY")
+        ' Opening the close shows its preview; leaving it posts nothing.
+        ProgramMenu.OpenProgram(Of DailyCloseForm)("dp007")
+        Ui.CloseAll()
+        Assert.Equal({"1"}, Rows("SELECT DISTINCT DATEDIFF(CURDATE(), inv_date) FROM invd1"))
+        Assert.Equal({"1"}, Rows("SELECT DISTINCT DATEDIFF(CURDATE(), inv_date) FROM inv_his"))
+    End Sub
+
+    <Fact>
     Public Sub ReprintPrintsTheSameTotals()
         CloseDay()
         Dim started = Now

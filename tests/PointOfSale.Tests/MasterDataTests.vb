@@ -68,6 +68,17 @@ Public Class MasterDataTests
         Assert.Contains("品牌編號: D01 已經存在", Messages)
         Assert.Same(f.TextBox0, Ui.Get(Function() f.ActiveControl))
         Assert.Equal("第一品牌", Sql("SELECT * FROM brand WHERE brand_code = 'D01'").Rows(0).Item(3))
+        ' A save refused for a blank code leaves the screen adding a new brand.
+        Ui.Run(Sub()
+                   f.new_butt.PerformClick()
+                   f.save_butt.PerformClick()
+                   f.TextBox0.Text = "D02"
+                   f.TextBox1.Focus()
+                   f.TextBox1.Text = "第二品牌"
+                   f.save_butt.PerformClick()
+               End Sub)
+        Assert.Contains("品牌編號:  不可儲存", Messages)
+        Assert.Equal("品牌編號: D02 已經儲存", Ui.Get(Function() f.status.Text))
     End Sub
 
     ' Category, vendor and remark run the brand screen's code on their own tables.

@@ -67,20 +67,27 @@ Public Class SystemTests
     Public Sub GrantedProgramIsAcceptedAtLogin()
         TestDb.Start()
         AddUser("U02", "2468")
+        ' A right to a program that needs no password now (dp003) is not in the grid and stays; the
+        ' right to ms003 is taken back in the grid.
+        TestDb.Sh("sqlite3 '" & TestDb.DataDir & "guser.dat' ""INSERT INTO pgmaccess VALUES ('U02', NULL, '', 'dp003', ''), ('U02', NULL, '', 'ms003', '')""")
         Dim f = ProgramMenu.OpenProgram(Of UserProgramSettingsForm)("sm003")
         Ui.Run(Sub()
                    f.TextBox0.Focus()
                    f.TextBox0.Text = "u02"
                    f.DataGrid1.Focus()
                End Sub)
-        Dim ms002 = GridRow(f.DataGrid1, "ms002")
+        Dim ms002 = GridRow(f.DataGrid1, "ms002"), ms003 = GridRow(f.DataGrid1, "ms003")
         Ui.Run(Sub()
                    f.DataGrid1.CurrentCell = New DataGridCell(ms002, 4)
                    f.DataGrid1.Item(ms002, 4) = "Y"
+                   f.DataGrid1.CurrentCell = New DataGridCell(ms003, 4)
+                   f.DataGrid1.Item(ms003, 4) = "N"
                    f.save_butt.PerformClick()
                End Sub)
         Assert.Equal("使用者編號: U02 已經儲存", Ui.Get(Function() f.status.Text))
         Assert.Equal(1, Access("SELECT * FROM pgmaccess WHERE user_code = 'U02' AND pgmid = 'ms002'").Rows.Count)
+        Assert.Equal(1, Access("SELECT * FROM pgmaccess WHERE user_code = 'U02' AND pgmid = 'dp003'").Rows.Count)
+        Assert.Equal(0, Access("SELECT * FROM pgmaccess WHERE user_code = 'U02' AND pgmid = 'ms003'").Rows.Count)
         Ui.CloseAll()
         ' The menu's login for ms002 now lets U02 in.
         Assert.NotNull(ProgramMenu.OpenProgram(Of CategoryForm)("ms002", "U02", "2468"))
@@ -106,6 +113,7 @@ Public Class SystemTests
                      End Sub
         change("9999", "2222", "2222")
         Assert.Contains("使用者 舊密碼 不乎", Messages)
+        change("1111", "", "")
         change("1111", "2222", "3333")
         Assert.Contains("使用者 新密碼 未能確認", Messages)
         Assert.Equal("1111", Access("SELECT user_passwd FROM guser WHERE user_code = 'U03'").Rows(0).Item(0))
