@@ -357,6 +357,7 @@ con3:
             Sortkey = TextBox0.Text
         End If
         newflag = False
+Save_End:
         Exit Sub
 On_Err2:
         Beep()
@@ -368,12 +369,14 @@ On_Err2:
         If Err.Number = 75 Or Err.Number = 52 Then
             trynumber3 = 0
             writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textboxes(0).Text & "-save-")
-            MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textboxes(0).Text & "-" & vbCrLf & "檔案更新中,請稍候!!!", 32)
+            If MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textboxes(0).Text & "-" & vbCrLf & "檔案更新中,請稍候!!!", 32 Or MsgBoxStyle.RetryCancel) = MsgBoxResult.Cancel Then
+                Resume Save_End
+            End If
             Resume
         End If
         writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textboxes(0).Text & "-save-")
         MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textboxes(0).Text & "-")
-        Resume Next
+        Resume Save_End
     End Sub
 
     Private Sub del_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles del_butt.Click

@@ -454,6 +454,7 @@ Public Class ProgramSettingsForm
             status.Text = "公司編號: " & textbox(0).Text & " 已經儲存"
             Sortkey = textbox(0).Text
         End If
+Save_End:
         Me.Cursor = Cursors.Default
         Exit Sub
 err_rtn:
@@ -469,14 +470,16 @@ err_rtn:
             errcount = 0
             writeerrlog(Me.Name, Err.Number & " " & Err.Description & textbox(0).Text & "-save-")
 
-            MsgBox(Err.Number & " " & Err.Description & textbox(0).Text & "-" & vbCrLf & "檔案更新中,請稍候!!!", vbExclamation)
+            If MsgBox(Err.Number & " " & Err.Description & textbox(0).Text & "-" & vbCrLf & "檔案更新中,請稍候!!!", vbExclamation Or MsgBoxStyle.RetryCancel) = MsgBoxResult.Cancel Then
+                Resume Save_End
+            End If
             Resume
             ' the file is locked by another program or user
         End If
-        ' Any other error is logged and shown, and the save continues with the next statement.
+        ' Any other error is logged and shown, and the save stops.
         writeerrlog(Me.Name, Err.Number & " " & Err.Description & textbox(0).Text & "-save-")
         MsgBox(Err.Number & " " & Err.Description & textbox(0).Text & "-")
-        Resume Next
+        Resume Save_End
     End Sub
 
     Private Sub del_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles del_butt.Click

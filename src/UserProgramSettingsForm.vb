@@ -489,12 +489,12 @@ Partial Public Class UserProgramSettingsForm
             status.Text = "使用者編號: " & textbox(0).Text & " 已經儲存"
             Sortkey = textbox(0).Text
         End If
+Save_End:
         Me.Cursor = Cursors.Default
         Exit Sub
 ' In debug mode errors are not trapped here. Otherwise the first error retries the failing
 ' statement after 200 ms. Errors 75 and 52 reset the counter, log the error, show a wait message
-' and retry again, so they repeat for as long as the error persists. Any other error is logged and
-' skipped with Resume Next.
+' and retry again until the user chooses Cancel. Any other error is logged and ends the save.
 ErrHandler1:
         Beep()
         retry_no = retry_no + 1
@@ -503,12 +503,14 @@ ErrHandler1:
         If Err.Number = 75 Or Err.Number = 52 Then
             retry_no = 0
             writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-" & "save-")
-            MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-" & vbLf & "檔案更新中,請稍候!!!", MsgBoxStyle.Critical)
+            If MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-" & vbLf & "檔案更新中,請稍候!!!", MsgBoxStyle.Critical Or MsgBoxStyle.RetryCancel) = MsgBoxResult.Cancel Then
+                Resume Save_End
+            End If
             Resume
         End If
         writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-" & "save-")
         MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-")
-        Resume Next
+        Resume Save_End
     End Sub
     Private Sub del_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles del_butt.Click
         If testPgmLogicOn Then testPgmLogic += "del_butt_click | "
