@@ -73,6 +73,19 @@ Public Class PurchaseTests
     End Sub
 
     <Fact>
+    Public Sub QuantityBeforeAPlusIsTakenForTheCodeAfterIt()
+        Dim f = OpenPurchase()
+        Ui.Run(Sub() f.new_butt.PerformClick())
+        Ui.Wait()
+        ' SendKeys takes "+" for Shift, so the cell's text is written whole once typing has begun.
+        Send("3")
+        Ui.Run(Sub() f.ActiveControl.Text = "3+PU2")
+        Send("{Tab}")
+        Assert.Equal({"PU2", "3"}, Ui.Get(Function() {CStr(f.DataGrid1(0, 1)), CStr(f.DataGrid1(0, 4))}))
+        Assert.Empty(Messages)
+    End Sub
+
+    <Fact>
     Public Sub UnknownVendorIsRefused()
         Dim f = OpenPurchase()
         Ui.Run(Sub()
