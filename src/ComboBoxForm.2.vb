@@ -71,9 +71,9 @@ Partial Public Class ComboBoxForm
     Private Sub ComboBoxForm_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         ' Only when mainmenu is 2 does closing this form open mainfrm2.
         If mainmenu = 2 Then
-            Dim god As Form
-            god = New mainfrm2
-            god.Show()
+            Dim mainMenuForm As Form
+            mainMenuForm = New mainfrm2
+            mainMenuForm.Show()
 
         End If
     End Sub

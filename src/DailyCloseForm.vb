@@ -98,7 +98,7 @@ Public Class DailyCloseForm
 
     End Sub
 
-    Private Sub exit_bott_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles exit_butt.Click
+    Private Sub exit_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles exit_butt.Click
         Me.Close()
     End Sub
 

@@ -407,21 +407,21 @@ err1:
     End Sub
 
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
-        Dim DriveLetterStr As String
-        Dim tempx As Single
-        Dim temp As Single
+        Dim printLine As String
+        Dim lineX As Single
+        Dim lineY As Single
         Dim i As Integer
         Dim pf10 As New System.Drawing.Font("細明體", 10)
         Dim pf10u As New System.Drawing.Font("細明體", 10, System.Drawing.FontStyle.Underline)
         Dim printPoint As System.Drawing.PointF
         Dim actualfont As System.Drawing.Font
         actualfont = pf10
-        temp = 0
-        tempx = e.MarginBounds.Left()
+        lineY = 0
+        lineX = e.MarginBounds.Left()
         printPoint.Y = e.MarginBounds.Top()
         ' These override the margin bounds read just above with the margins set in BeginPrint
         ' (left 60, top 5).
-        tempx = PrintDocument1.DefaultPageSettings.Margins.Left()
+        lineX = PrintDocument1.DefaultPageSettings.Margins.Left()
         printPoint.Y = PrintDocument1.DefaultPageSettings.Margins.Top()
 
         ' The two- and three-paper types step two pages per sheet.
@@ -433,10 +433,10 @@ err1:
         For i = 1 To linemax
             ' Line i of page pageno is prline(i + (pageno - 1) * linemax). With linemax 60, page 2
             ' prints prline(61) to prline(120).
-            DriveLetterStr = prline(i + (pageno - 1) * linemax)
+            printLine = prline(i + (pageno - 1) * linemax)
             ' The first line sits one line height below the top margin, not on it.
-            temp = printPoint.Y + i * actualfont.GetHeight(e.Graphics)
-            e.Graphics.DrawString(DriveLetterStr, actualfont, System.Drawing.Brushes.Black, tempx, temp, New System.Drawing.StringFormat)
+            lineY = printPoint.Y + i * actualfont.GetHeight(e.Graphics)
+            e.Graphics.DrawString(printLine, actualfont, System.Drawing.Brushes.Black, lineX, lineY, New System.Drawing.StringFormat)
         Next i
         If papernotype = 0 Then
             If pageno >= pagemax Then

@@ -158,8 +158,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
     Private Sub TextBox0_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox0.KeyDown
         texti = 0
         ' Passes the Keys name, not a code: Enter gives "Return", and the down arrow gives "Down".
-        Dim KeyAscii As String = e.KeyCode.ToString
-        TextBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        TextBox_KeyDown(keypress2)
     End Sub
 
     Private Sub TextBox0_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox0.KeyPress
@@ -210,8 +210,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
         texti = 1
-        Dim KeyAscii As String = e.KeyCode.ToString
-        TextBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        TextBox_KeyDown(keypress2)
     End Sub
 
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
@@ -252,8 +252,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub TextBox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox2.KeyDown
         texti = 2
-        Dim KeyAscii As String = e.KeyCode.ToString
-        TextBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        TextBox_KeyDown(keypress2)
     End Sub
 
     Private Sub TextBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
@@ -294,8 +294,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub TextBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox3.KeyDown
         texti = 3
-        Dim KeyAscii As String = e.KeyCode.ToString
-        TextBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        TextBox_KeyDown(keypress2)
     End Sub
 
     Private Sub TextBox3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox3.KeyPress
@@ -336,8 +336,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub TextBox4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox4.KeyDown
         texti = 4
-        Dim KeyAscii As String = e.KeyCode.ToString
-        TextBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        TextBox_KeyDown(keypress2)
     End Sub
 
     Private Sub TextBox4_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox4.KeyPress
@@ -378,8 +378,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub TextBox5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox5.KeyDown
         texti = 5
-        Dim KeyAscii As String = e.KeyCode.ToString
-        TextBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        TextBox_KeyDown(keypress2)
     End Sub
 
     Private Sub TextBox5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox5.KeyPress
@@ -420,8 +420,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub TextBox6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox6.KeyDown
         texti = 6
-        Dim KeyAscii As String = e.KeyCode.ToString
-        TextBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        TextBox_KeyDown(keypress2)
     End Sub
 
     Private Sub TextBox6_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox6.KeyPress
@@ -462,8 +462,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub TextBox8_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox8.KeyDown
         texti = 8
-        Dim KeyAscii As String = e.KeyCode.ToString
-        TextBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        TextBox_KeyDown(keypress2)
     End Sub
 
     Private Sub TextBox8_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox8.KeyPress
@@ -504,8 +504,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub TextBox9_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox9.KeyDown
         texti = 9
-        Dim KeyAscii As String = e.KeyCode.ToString
-        TextBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        TextBox_KeyDown(keypress2)
     End Sub
 
     Private Sub TextBox9_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox9.KeyPress
@@ -550,8 +550,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub ComboBox0_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComboBox0.KeyDown
         texti = 0
-        Dim KeyAscii As String = e.KeyCode.ToString
-        ComboBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        ComboBox_KeyDown(keypress2)
     End Sub
 
     Private Sub ComboBox0_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox0.KeyPress
@@ -597,8 +597,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub ComboBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComboBox1.KeyDown
         texti = 1
-        Dim KeyAscii As String = e.KeyCode.ToString
-        ComboBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        ComboBox_KeyDown(keypress2)
     End Sub
 
     Private Sub ComboBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox1.KeyPress
@@ -635,8 +635,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub ComboBox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComboBox2.KeyDown
         texti = 2
-        Dim KeyAscii As String = e.KeyCode.ToString
-        ComboBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        ComboBox_KeyDown(keypress2)
     End Sub
 
     Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox2.KeyPress
@@ -673,8 +673,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub ComboBox3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComboBox3.KeyDown
         texti = 3
-        Dim KeyAscii As String = e.KeyCode.ToString
-        ComboBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        ComboBox_KeyDown(keypress2)
     End Sub
 
     Private Sub ComboBox3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox3.KeyPress
@@ -711,8 +711,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub ComboBox8_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComboBox8.KeyDown
         texti = 8
-        Dim KeyAscii As String = e.KeyCode.ToString
-        ComboBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        ComboBox_KeyDown(keypress2)
     End Sub
 
     Private Sub ComboBox8_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox8.KeyPress
@@ -749,8 +749,8 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
 
     Private Sub ComboBox9_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComboBox9.KeyDown
         texti = 9
-        Dim KeyAscii As String = e.KeyCode.ToString
-        ComboBox_KeyDown(KeyAscii)
+        Dim keypress2 As String = e.KeyCode.ToString
+        ComboBox_KeyDown(keypress2)
     End Sub
 
     Private Sub ComboBox9_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox9.KeyPress

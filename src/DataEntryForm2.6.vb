@@ -53,8 +53,8 @@ Partial Public Class DataEntryForm2
 
     Private Sub DataEntryForm2_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
         If mainmenu = 2 Then
-            Dim god As New mainfrm2
-            god.Show()
+            Dim mainMenuForm As New mainfrm2
+            mainMenuForm.Show()
         End If
     End Sub
 

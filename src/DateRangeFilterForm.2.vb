@@ -253,11 +253,11 @@ Partial Public Class DateRangeFilterForm
         End If
 
         ' Errors raised before this point, including the workbook setup above, are not routed to
-        ' err_Renamed.
+        ' errhandle.
         If debugon Then
             On Error GoTo 0
         Else
-            On Error GoTo err_Renamed
+            On Error GoTo errhandle
         End If
 
         ' Each start field must hold a value or "*"; an empty one leaves silently with no report.
@@ -418,7 +418,7 @@ exit1:
 ' The first error retries the failing statement after a short pause. Errors 75 and 52 reset the
 ' counter, log, and retry after the message is closed, so they repeat for as long as they recur.
 ' Any other error is logged and execution continues with the next statement.
-err_Renamed:
+errhandle:
         Beep()
         recheck = recheck + 1
         Sleep(200)

@@ -292,7 +292,7 @@ gg:
     End Sub
 
     Private Sub TextBox_Validating(ByRef texterr As Boolean)
-        Dim texterr2 As Date
+        Dim parseddate As Date
         Dim retval As Integer
         Dim ss As String
         ' This resets the parameter, not the field of the same name, so the caller always receives
@@ -319,8 +319,8 @@ gg:
                 End If
             Case 4, 5
                 ' Dates are parsed and then written back in the report's display form.
-                texterr2 = date1.Formatdate3(textbox(texti).Text)
-                textbox(texti).Text = date1.Formatdate2(texterr2)
+                parseddate = date1.Formatdate3(textbox(texti).Text)
+                textbox(texti).Text = date1.Formatdate2(parseddate)
         End Select
     End Sub
     Private Sub TextBox_LostFocus()

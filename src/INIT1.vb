@@ -194,7 +194,7 @@ Module Init1
     ''' </summary>
     Public Sub savesqldbase(ByVal sqlstr As String, ByVal dt As DataTable, ByRef dbsaveerr As Integer)
         Dim da As New MySqlDataAdapter
-        Dim errnum As Integer, dbconn As MySqlConnection, dt1 As New DataTable, mscb As MySqlCommandBuilder
+        Dim rowsWritten As Integer, dbconn As MySqlConnection, dt1 As New DataTable, mscb As MySqlCommandBuilder
 
         dbsaveerr = 1
 
@@ -217,8 +217,8 @@ Module Init1
         ' Update sends only the rows of dt whose RowState is Added, Modified or Deleted, and marks
         ' them Unchanged afterwards, so an immediate second call writes nothing. A modified or
         ' deleted row that matches no row in the database raises a concurrency exception.
-        errnum = da.Update(dt1)
-        If errnum <> 0 Then
+        rowsWritten = da.Update(dt1)
+        If rowsWritten <> 0 Then
             dbsaveerr = 0
         End If
         da.Dispose()
@@ -251,7 +251,7 @@ Module Init1
     Public Sub savemdbdbase(ByVal dbname As String, ByVal sqlstr As String, ByRef dt As DataTable, ByRef dbsaveerr As Integer)
 
         'Insert or update existing record
-        Dim errnum As Integer
+        Dim rowsWritten As Integer
         Dim dt1 As New DataTable
         Dim msconn As String = ""
 
@@ -270,9 +270,9 @@ Module Init1
         dt1.Clear()
         dt1 = dt
 
-        errnum = da.Update(dt1)
+        rowsWritten = da.Update(dt1)
 
-        If errnum <> 0 Then
+        If rowsWritten <> 0 Then
             dbsaveerr = 0
         End If
 
@@ -1662,7 +1662,7 @@ Module Init1
             Dim DataTable2, DataTable3 As New DataTable
             Dim fq1 As Boolean, fq2 As Integer, FieldName As String, N_Fieldtype1 As String, O_FieldType1 As String
             Dim x1, x2, x3 As Integer, xn As String, xo As String
-            Dim NullTable As Boolean, ModifyStr, M2 As String
+            Dim tableExists As Boolean, ModifyStr, M2 As String
             Dim dbopenrst As Integer = 0
 
             NullTempDatatable.Clear()
@@ -1670,16 +1670,16 @@ Module Init1
             ' SHOW TABLES returns one row per table with the name in column 0. Names are compared
             ' trimmed and with VB's case-sensitive string equality.
             Call opensqldbase(sqlstr, NullTempDatatable, dbopenrst)
-            NullTable = False
+            tableExists = False
             For fq2 = 0 To NullTempDatatable.Rows.Count - 1
                 If Trim(NullTempDatatable.Rows(fq2)(0)) = Trim(DTableName) Then
-                    NullTable = True
+                    tableExists = True
                 End If
             Next
             ' A missing table is created with field 0 only. DESCRIBE then reports one column, and
             ' the loop below adds every later field with ADD COLUMN, so a new table and an
             ' existing one are upgraded by the same path.
-            If NullTable = False Then
+            If tableExists = False Then
                 M2 = DefDataType(0)
                 xn = "(" & Trim(DfldName(0)) & " " & M2 & ")"
                 NullTempDatatable.Clear()

@@ -76,7 +76,7 @@ Partial Public Class InvoiceEntryForm
 
         hinvperiod = 24         ' default 24 (hour)
         defaultpaycash = "CASH" ' default paymeth = CASH
-        _amountDecimalPlaces = 10              ' default (10 or 20) times of paid_amount for parking
+        _amountDecimalFactor = 10              ' default (10 or 20) times of paid_amount for parking
         disp_cashexchange = True ' default display exchange cash
         checknegativestock = True  ' default always check stock must not be negative
         allownegativestock = False  ' default do not allow stock to be negative

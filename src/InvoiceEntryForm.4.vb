@@ -23,7 +23,7 @@ Partial Public Class InvoiceEntryForm
         Dim newissueno As String
         Dim newshopid As String
         Dim sqlstring As String
-        Dim sqlstr As String
+        Dim storedDeposit As String
         Dim dispdatestr As String
         Dim prdstr As String
         Dim tempdbl As Double
@@ -80,14 +80,14 @@ Partial Public Class InvoiceEntryForm
             MsgBox("發票編號: " & textbox(0).Text & " 不可儲存")
             GoTo bye
         End If
-        sqlstr = "N"
+        storedDeposit = "N"
         Dim storedCompleted As String = "N"
         If dbopenrst > 0 Then
-            ' sqlstr and storedCompleted keep columns 26 (deposit) and 29 (deposit_completed) of the
+            ' storedDeposit and storedCompleted keep columns 26 (deposit) and 29 (deposit_completed) of the
             ' header as stored before this save, defaulting to "N"; they decide the deposit skip
             ' further down.
             If Not IsDBNull(masterfile.Rows(0).Item(26)) Then
-                sqlstr = masterfile.Rows(0).Item(26)
+                storedDeposit = masterfile.Rows(0).Item(26)
             End If
             If Not IsDBNull(masterfile.Rows(0).Item(29)) Then storedCompleted = masterfile.Rows(0).Item(29)
         End If
@@ -288,7 +288,7 @@ Partial Public Class InvoiceEntryForm
             ' Saving a deposit sale that is stored as not yet completed (its lines are not in
             ' stock) skips the stock reversal and history delete and goes straight to replacing
             ' the lines.
-            If (isDeposit = True And sqlstr = "Y" And storedCompleted <> "Y") Then GoTo doneupdate
+            If (isDeposit = True And storedDeposit = "Y" And storedCompleted <> "Y") Then GoTo doneupdate
         End If
 
         'remove back the stock qty
@@ -426,16 +426,16 @@ doneupdate:
                                     tempdbl = tempdbl * (detailfile1.Rows(thisrow).Item(10) / 100)
                                 End If
                             End If
-                            ' _amountDecimalPlaces is used as a multiplier, not a count of digits.
+                            ' _amountDecimalFactor is used as a multiplier, not a count of digits.
                             ' With 100, 28.3305 becomes Int(2833.55) / 100 = 28.33.
-                            tempdbl = Int((tempdbl * _amountDecimalPlaces) + 0.5) / _amountDecimalPlaces
+                            tempdbl = Int((tempdbl * _amountDecimalFactor) + 0.5) / _amountDecimalFactor
 
                             If Not IsDBNull(masterfile.Rows(0).Item(21)) Then
                                 If Not masterfile.Rows(0).Item(21) = 0 Then
                                     tempdbl = tempdbl * (masterfile.Rows(0).Item(21) / 100)
                                 End If
                             End If
-                            tempdbl = Int((tempdbl * _amountDecimalPlaces) + 0.5) / _amountDecimalPlaces
+                            tempdbl = Int((tempdbl * _amountDecimalFactor) + 0.5) / _amountDecimalFactor
                             detailfile1.Rows(thisrow).Item(9) = tempdbl
 
 
@@ -539,7 +539,7 @@ doneupdate:
                         tempdbl = tempdbl * (masterfile.Rows(0).Item(21) / 100)
                     End If
                 End If
-                tempdbl = Int((tempdbl * _amountDecimalPlaces) + 0.5) / _amountDecimalPlaces
+                tempdbl = Int((tempdbl * _amountDecimalFactor) + 0.5) / _amountDecimalFactor
 
                 invhisfile.Rows(thisrow).Item(11) = tempdbl
                 invhisfile.Rows(thisrow).Item(12) = detailfile1.Rows(i).Item(14)

@@ -38,9 +38,9 @@ Partial Public Class InvoiceEntryForm
 		If Not IsDBNull(DataGrid1(crow, 4)) Then
 			t_disc = t_disc * DataGrid1(crow, 4)
 		End If
-		' _amountDecimalPlaces is used as a scale factor, not a digit count. With 100, 12.345
+		' _amountDecimalFactor is used as a scale factor, not a digit count. With 100, 12.345
 		' becomes Int(1234.5 + 0.5) / 100 = 12.35.
-		t_disc = Int(t_disc * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+		t_disc = Int(t_disc * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 		EnterCellTxt = False
 		DataGrid1(crow, 7) = t_disc
 		Exit Sub
@@ -83,13 +83,13 @@ errhandle:
 				End If
 			End If
 		Next
-		t_tot = Int(t_tot * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+		t_tot = Int(t_tot * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 		textbox(3).Text = Format(t_tot, "#,###,##0.00")
 		' Only these exact strings mean no invoice discount. Otherwise textbox 4 is a percentage
 		' to pay: 200 × 95 / 100 = 190.
 		If textbox(4).Text <> "" And textbox(4).Text <> "0.00" And textbox(4).Text <> "0" Then
 			t_tot = t_tot * CDbl(textbox(4).Text) / 100
-			t_tot = Int(t_tot * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+			t_tot = Int(t_tot * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 			textbox(5).Text = Format(t_tot, "#,###,##0.00")
 		Else
 			textbox(5).Text = Format(t_tot, "#,###,##0.00")
@@ -134,39 +134,39 @@ errhandle:
 			t_pay1 = CDbl(textbox(8).Text)
 			' A zero rate means the tender amount is used without conversion.
 			If payexchangerate1 <> 0 Then
-				t_pay1 = Int(t_pay1 * payexchangerate1 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+				t_pay1 = Int(t_pay1 * payexchangerate1 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 			End If
 			t_pay2 = t_pay1
 			remaindamt1 = remaindamt1 - t_pay1
-			t_pay2 = Int(t_pay2 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
-			remaindamt1 = Int(remaindamt1 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+			t_pay2 = Int(t_pay2 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
+			remaindamt1 = Int(remaindamt1 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 		End If
 
 		If textbox(10).Text <> "" Then
 			t_pay1 = CDbl(textbox(11).Text)
 			If payexchangerate2 <> 0 Then
-				t_pay1 = Int(t_pay1 * payexchangerate2 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+				t_pay1 = Int(t_pay1 * payexchangerate2 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 			End If
 			t_pay2 = t_pay2 + t_pay1
 			remaindamt1 = remaindamt1 - t_pay1
-			t_pay2 = Int(t_pay2 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
-			remaindamt1 = Int(remaindamt1 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+			t_pay2 = Int(t_pay2 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
+			remaindamt1 = Int(remaindamt1 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 		End If
 		If textbox(13).Text <> "" Then
 			t_pay1 = CDbl(textbox(14).Text)
 			If payexchangerate3 <> 0 Then
-				t_pay1 = Int(t_pay1 * payexchangerate3 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+				t_pay1 = Int(t_pay1 * payexchangerate3 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 			End If
 			t_pay2 = t_pay2 + t_pay1
 			remaindamt1 = remaindamt1 - t_pay1
-			t_pay2 = Int(t_pay2 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
-			remaindamt1 = Int(remaindamt1 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+			t_pay2 = Int(t_pay2 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
+			remaindamt1 = Int(remaindamt1 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 		End If
 		remaindamt2 = remaindamt1
 		If remaindamt1 < 0 Then
 			remaindamt = -remaindamt1
 			remaindamt1 = 0
-			remaindamt = Int(remaindamt * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+			remaindamt = Int(remaindamt * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 		Else
 			remaindamt = 0
 		End If
@@ -180,7 +180,7 @@ errhandle:
 			' Adding the change back to the negative balance gives -20 + 20 = 0, so the caller
 			' sees 0 when cash covers the overpayment.
 			remaindamt2 = remaindamt2 + remaindamt
-			remaindamt2 = Int(remaindamt2 * _amountDecimalPlaces + 0.5) / _amountDecimalPlaces
+			remaindamt2 = Int(remaindamt2 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 		ElseIf textbox(10).Text = defaultpaycash Then
 			textbox(12).Text = Format(remaindamt, "#,###,##0.00")
 			If disp_cashexchange Then

@@ -120,7 +120,7 @@ Partial Public Class InvoiceEntryForm
 
     Dim recaltotamt As Boolean
     Dim defaultpaycash As String
-    Dim _amountDecimalPlaces As Integer
+    Dim _amountDecimalFactor As Integer
     ''' <summary>
     ''' All three rates are Double and stay 0 until they are assigned.
     ''' </summary>

@@ -10,12 +10,12 @@ Module ProgramRoutines
 
     Public Function CheckBarCode(ByRef PrdKeyCode As String, ByRef PrdKeyQty As Integer) As Boolean
         ' Check bar code input
-        Dim tran1 As New System.Data.DataTable
+        Dim prdkeydt As New System.Data.DataTable
         Dim Query1 As String
         Dim rowmax3 As Integer
-        Dim errno1 As Integer
+        Dim rowcount As Integer
 
-        errno1 = 0
+        rowcount = 0
         If PrdKeyCode = "" Then
             Return False
         End If
@@ -23,14 +23,14 @@ Module ProgramRoutines
         PrdKeyCode = UCase(PrdKeyCode)
         PrdKeyQty = 0
 
-        tran1.Clear()
+        prdkeydt.Clear()
         Query1 = "SELECT * FROM prd_key where prd_key = '" & PrdKeyCode.Replace("\", "\\").Replace("'", "''") & "' order by prd_key "
-        Call opensqldbase(Query1, tran1, errno1)
+        Call opensqldbase(Query1, prdkeydt, rowcount)
 
-        rowmax3 = tran1.Rows.Count - 1
-        If tran1.Rows.Count = 1 Then
-            PrdKeyCode = UCase(tran1.Rows(0).Item(1))
-            PrdKeyQty = CInt(tran1.Rows(0).Item(4))
+        rowmax3 = prdkeydt.Rows.Count - 1
+        If prdkeydt.Rows.Count = 1 Then
+            PrdKeyCode = UCase(prdkeydt.Rows(0).Item(1))
+            PrdKeyQty = CInt(prdkeydt.Rows(0).Item(4))
             CheckBarCode = True
 
         Else

@@ -36,7 +36,7 @@ Partial Public Class PurchaseForm
 
     Private Sub myGridTable_Column_Changing(ByVal sender As Object, ByVal e As System.Data.DataColumnChangeEventArgs)
         If testPgmLogicOn = True Then testPgmLogic = testPgmLogic & "myGridTable_Column_Changing-"
-        If debugon Then On Error GoTo 0 Else On Error GoTo err_Renamed
+        If debugon Then On Error GoTo 0 Else On Error GoTo errhandle
         'to trapping the the before change value
         crow = DataGrid1.CurrentCell.RowNumber
         ccol = e.Column.Ordinal
@@ -237,7 +237,7 @@ Partial Public Class PurchaseForm
         End If   '1
         Exit Sub
 ' Logs the error and carries on with the next statement, so the handler does not stop part way.
-err_Renamed:
+errhandle:
         Beep()
         writeerrlog(Me.Name, CStr(Err.Number) & " " & ErrorToString(Err.Number))
         Resume Next
@@ -246,7 +246,7 @@ err_Renamed:
 
     Private Sub myGridTable_Column_Changed(ByVal sender As Object, ByVal e As System.Data.DataColumnChangeEventArgs)
         If testPgmLogicOn = True Then testPgmLogic = testPgmLogic & "myGridTable_Column_Changed-"
-        If debugon Then On Error GoTo 0 Else On Error GoTo err_Renamed
+        If debugon Then On Error GoTo 0 Else On Error GoTo errhandle
         crow = DataGrid1.CurrentCell.RowNumber
         ccol = e.Column.Ordinal
         If Not IsDBNull(e.ProposedValue) Then
@@ -275,7 +275,7 @@ err_Renamed:
         ' The new value becomes the "before" value for the next edit.
         lastval = cval
         Exit Sub
-err_Renamed:
+errhandle:
         Beep()
         writeerrlog(Me.Name, CStr(Err.Number) & " " & ErrorToString(Err.Number))
         Resume Next
@@ -322,7 +322,7 @@ err_Renamed:
         If DataGrid1.Item(crow, 1) = "0" Then Exit Sub
         If DataGrid1.Item(crow, 1) = "d" Then Exit Sub
         If DataGrid1.Item(crow, 1) = "D" Then Exit Sub
-        If debugon Then On Error GoTo 0 Else On Error GoTo err_Renamed
+        If debugon Then On Error GoTo 0 Else On Error GoTo errhandle
 
         curramt = 0    'default
         If Not IsDBNull(DataGrid1.Item(crow, 5)) Then
@@ -345,7 +345,7 @@ err_Renamed:
         Me.EnterCellTxt = False
         DataGrid1.Item(crow, 7) = curramt   'amt
         Exit Sub
-err_Renamed:
+errhandle:
         Beep()
         writeerrlog(Me.Name, CStr(Err.Number) & " " & ErrorToString(Err.Number))
         Resume Next
@@ -358,7 +358,7 @@ err_Renamed:
         If testPgmLogicOn Then
             testPgmLogic = testPgmLogic & "caltotamt- | "
         End If
-        If debugon Then On Error GoTo 0 Else On Error GoTo err_Renamed
+        If debugon Then On Error GoTo 0 Else On Error GoTo errhandle
         recaltotamt = False
         Gridmaxrow = myGridTable.Rows.Count - 1
         totamt = 0
@@ -377,7 +377,7 @@ err_Renamed:
         ' Always shown with two decimals, whatever the rounding step is.
         Me.textbox(3).Text = Format(CDbl(totamt), "#,###,##0.00") 'amt
         Exit Sub
-err_Renamed:
+errhandle:
         Beep()
         writeerrlog(Me.Name, CStr(Err.Number) & " " & ErrorToString(Err.Number))
         Resume Next
@@ -394,7 +394,7 @@ err_Renamed:
             testPgmLogic = testPgmLogic & "reccalamt- | "
         End If
         If myGridTable.Rows.Count = 0 Then Exit Sub
-        If debugon Then On Error GoTo 0 Else On Error GoTo err_Renamed
+        If debugon Then On Error GoTo 0 Else On Error GoTo errhandle
 
         Gridmaxrow = myGridTable.Rows.Count - 1
         rowgridindex = -1
@@ -427,7 +427,7 @@ next_row:
         Gridmaxrow = myGridTable.Rows.Count - 1
         caltotamt()
         Exit Sub
-err_Renamed:
+errhandle:
         Beep()
         writeerrlog(Me.Name, CStr(Err.Number) & " " & ErrorToString(Err.Number))
         Resume Next
@@ -456,7 +456,7 @@ err_Renamed:
         If testPgmLogicOn Then
             testPgmLogic = testPgmLogic & "DataGrid1_Enter-"
         End If
-        If debugon Then On Error GoTo 0 Else On Error GoTo err_Renamed
+        If debugon Then On Error GoTo 0 Else On Error GoTo errhandle
         checknegativestock = True
         EnterCellTxt = True
         lastvalerr = False
@@ -480,7 +480,7 @@ err_Renamed:
             status.Text = "0= 離開"
         End If
         Exit Sub
-err_Renamed:
+errhandle:
         Beep()
         writeerrlog(Me.Name, CStr(Err.Number) & " " & ErrorToString(Err.Number))
         Resume Next

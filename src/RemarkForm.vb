@@ -616,9 +616,9 @@ err1:
         If testPgmLogicOn Then
             testPgmLogic = testPgmLogic & "textbox_validating-" & texti & " | "
         End If
-        Dim xerr As Boolean
+        Dim foundflag As Boolean
         Dim rowno1 As Integer
-        Dim supcode As String
+        Dim choicestr As String
         texterr = False
         textleave = True
         Select Case texti
@@ -643,17 +643,17 @@ err1:
                         End If
                     Next rowno1
                 Else
-                    supcode = textbox(0).Text
-                    supcode = supcode.Replace(" ", "")
+                    choicestr = textbox(0).Text
+                    choicestr = choicestr.Replace(" ", "")
                     For rowno1 = 0 To selmaxrow1
                         If Trim(textbox(0).Text) = Trim(seldt1.Rows(rowno1)(0)) Then
-                            xerr = True
+                            foundflag = True
                             ' Sets rowIndex so up/down continue from the typed record.
                             rowIndex = rowno1
                             Exit For
                         End If
                     Next rowno1
-                    If xerr = False Then
+                    If foundflag = False Then
                         texterr = True
                         textleave = False
                         MsgBox("備註編號: " & textbox(0).Text & " 不存在")
@@ -770,8 +770,8 @@ err1:
         If testPgmLogicOn Then
             testPgmLogic = testPgmLogic & "combobox_leave-" & texti & " | "
         End If
-        Dim xerr As Boolean
-        Dim supcode As String
+        Dim foundflag As Boolean
+        Dim choicestr As String
         Dim rowno As Integer
         Select Case texti
             Case 0
@@ -796,25 +796,25 @@ err1:
                         End If
                     End If
 
-                    supcode = Combobox(texti).Items(Combobox(texti).SelectedIndex)
-                    supcode = supcode.Substring(0, 10)
+                    choicestr = Combobox(texti).Items(Combobox(texti).SelectedIndex)
+                    choicestr = choicestr.Substring(0, 10)
 
                     ' Set False so this write does not load the record; it is loaded below only
                     ' when the code is found.
                     textleave = False
-                    textbox(texti).Text = Trim(supcode)
-                    xerr = False
+                    textbox(texti).Text = Trim(choicestr)
+                    foundflag = False
                     For rowno = 0 To selmaxrow1
                         If Trim(textbox(texti).Text) = Trim(seldt1.Rows(rowno)(0)) Then
-                            xerr = True
+                            foundflag = True
                             rowIndex = rowno
                             Exit For
                         End If
                     Next rowno
-                    If xerr = True Then
+                    If foundflag = True Then
                         textleave = True
                         TextBox_TextChanged()
-                        xerr = False
+                        foundflag = False
                     End If
 
                     textbox(texti).Visible = True

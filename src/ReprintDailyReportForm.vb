@@ -103,7 +103,7 @@ Public Class ReprintDailyReportForm
         exit_butt.Left = 350
     End Sub
 
-    Private Sub exit_bott_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles exit_butt.Click
+    Private Sub exit_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles exit_butt.Click
         Me.Close()
     End Sub
 
@@ -133,7 +133,7 @@ Public Class ReprintDailyReportForm
 
         Dim errcnt As Integer = 0
         Dim i As Integer
-        Dim vost As Boolean
+        Dim preview As Boolean
         Dim tempstr As String
         Dim tempstr2 As String
         Dim shoprec As Integer                  ' mysql read
@@ -191,7 +191,7 @@ Public Class ReprintDailyReportForm
             ' With 999 lines per page the whole report lands on page 1. PrintPage reads
             ' prline(1..999) for it.
             linemax = 999
-            vost = False
+            preview = False
 
             msgstr = coname1
             CentreStr(msgstr)
@@ -344,8 +344,8 @@ Public Class ReprintDailyReportForm
             CentreStr(msgstr)
             prlineRtn(msgstr)
             prlineRtn("")
-            ' vost True shows a preview instead. Closing the preview also closes this form.
-            If vost = True Then
+            ' preview True shows a preview instead. Closing the preview also closes this form.
+            If preview = True Then
                 startprintinit()
                 PrintPreviewDialog1.Document = PrintDocument1
                 PrintPreviewDialog1.Text = "預覽 - " + printpgmname

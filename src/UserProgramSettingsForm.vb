@@ -41,12 +41,12 @@ Partial Public Class UserProgramSettingsForm
         status.Text = ""
     End Sub
     Private Sub UserProgramSettingsForm_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
-        Dim cb As Form
+        Dim mainMenuForm As Form
         If testPgmLogicOn Then testPgmLogic += "from_close | "
         ' Returning to mainfrm2 happens only when mainmenu is 2.
         If mainmenu = 2 Then
-            cb = New mainfrm2
-            cb.Show()
+            mainMenuForm = New mainfrm2
+            mainMenuForm.Show()
         End If
     End Sub
     ''' <summary>

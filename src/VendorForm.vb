@@ -304,9 +304,9 @@ Public Class VendorForm
         Dim savedr As DataRow
         Dim i As Integer
         Dim savecount As Integer
-        Dim lodbnor As Integer
+        Dim saveflag As Integer
         savers = 0
-        lodbnor = 1
+        saveflag = 1
         ' With debugon set, On Error GoTo 0 turns the handler off, so errors stop in the debugger
         ' instead of being retried or skipped.
         If debugon Then
@@ -380,16 +380,16 @@ Public Class VendorForm
             End If
         Next
         savesqlstr = "SELECT * FROM vendor where vendor_code = '" + MySqlHelper.EscapeString(textbox(0).Text) + "' order by vendor_code "
-        savesqldbase(savesqlstr, savedt, lodbnor)
+        savesqldbase(savesqlstr, savedt, saveflag)
         ' The cached list is reloaded after an insert so that up/down, the combo list and the
         ' duplicate check include the new code.
         If newflag Then
             opensqldbase(selsqlstr1, seldt1, seldbopenrst1)
             selmaxrow1 = seldt1.Rows.Count - 1
         End If
-        ' lodbnor starts at 1. The success message and the Sortkey update happen only when
+        ' saveflag starts at 1. The success message and the Sortkey update happen only when
         ' savesqldbase reports 0.
-        If lodbnor = 0 Then
+        If saveflag = 0 Then
             status.Text = "供應商編號: " & textbox(0).Text & " 已經儲存"
             Sortkey = TextBox0.Text
             newflag = False

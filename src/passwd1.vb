@@ -75,8 +75,8 @@ Public Class passwd1
     Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
         passwdok1 = False
         If mainmenu = 2 Then
-            Dim shopping As System.Windows.Forms.Form = New mainfrm2
-            shopping.Show()
+            Dim mainMenuForm As System.Windows.Forms.Form = New mainfrm2
+            mainMenuForm.Show()
         End If
         Me.Close()
     End Sub

@@ -264,7 +264,7 @@ Partial Public Class prdenq2
 
     End Sub
 
-    Private Sub exit_bott_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles exit_butt.Click
+    Private Sub exit_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles exit_butt.Click
 
         Me.Close()
 
