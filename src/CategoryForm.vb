@@ -420,7 +420,7 @@ err1:
         If Err.Number = 75 Or Err.Number = 52 Then
             errcount = 0
             writeerrlog(Me.Name, CStr(Err.Number) + " " + ErrorToString(Err.Number) + textbox(0).Text & "-save-")
-            MsgBox(CStr(Err.Number) + " " + ErrorToString(Err.Number) & textbox(0).Text & "-" + vbLf + "檔案更新中,請稍候!!!", 16)
+            MsgBox(CStr(Err.Number) + " " + ErrorToString(Err.Number) & textbox(0).Text & "-" + vbLf + "檔案更新中,請稍候!!!", MsgBoxStyle.Critical)
             Resume
         End If
         ' Any other error is logged and shown, and execution continues with the next statement.

@@ -103,12 +103,12 @@ Public Class DailyCloseForm
     End Sub
 
     Private Sub post_butt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles post_butt.Click
-        Dim dresult As Short
+        Dim dresult As MsgBoxResult
         Beep()
         Beep()
-        ' 260 is Yes/No (4) plus "second button is the default" (256). 6 is the Yes answer.
-        dresult = MsgBox("是否要進行 " & textboxes(0).Text & " 日結 ? ", 260, "日結")
-        If dresult = 6 Then
+        ' Yes/No with the second button as default, so Enter alone answers No.
+        dresult = MsgBox("是否要進行 " & textboxes(0).Text & " 日結 ? ", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, "日結")
+        If dresult = MsgBoxResult.Yes Then
             post_butt.Enabled = False
             exit_butt.Enabled = False
             posting = True

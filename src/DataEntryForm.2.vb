@@ -41,7 +41,7 @@ Partial Public Class DataEntryForm
         RadioBut_print12.Checked = False
         RadioBut_print13.Checked = True
         If PrintDocument1.PrinterSettings.IsValid = False Then
-            MsgBox("沒有設定印表機", 0)
+            MsgBox("沒有設定印表機", MsgBoxStyle.OkOnly)
             ok_butt.Enabled = False
         End If
         havepreview = False

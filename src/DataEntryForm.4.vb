@@ -116,7 +116,7 @@ Partial Public Class DataEntryForm
     ByVal e As System.EventArgs) Handles DateTimePicker4.TextChanged
         ' Field 4 mirrors DateTimePicker4 and is rewritten on every change of the picker.
         Dim netDate As Date
-        netDate = CType(DateTimePicker4.Value, Date)
+        netDate = DateTimePicker4.Value
         FormatDate(netDate)
         ' Set just before the assignment, so the TextChanged that it raises on field 4 sees a date
         ' write.
@@ -134,7 +134,7 @@ ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DateTimePicker5.KeyPr
     ByVal e As System.EventArgs) Handles DateTimePicker5.TextChanged
         ' Field 5 mirrors DateTimePicker5 in the same way that field 4 mirrors DateTimePicker4.
         Dim netDate As Date
-        netDate = CType(DateTimePicker5.Value, Date)
+        netDate = DateTimePicker5.Value
         FormatDate(netDate)
         textleave = True
         textbox(5).Text = date1.Formatdate2(netDate)

@@ -2535,12 +2535,12 @@ Module Init1
     'no. of txn run each time is to tell user to do maintenance e.g. backup dbf, pack dbf
 
 
-    Public DictItem(80) As DatadictInfo
+    Public DictItem(ItemMaxno) As DatadictInfo
     ''' <summary>
     ''' DictItemMaxfld(x) holds the MaxFld of DictItem(x) as cached by dictmain. Both arrays have
     ''' slots 0 to 80.
     ''' </summary>
-    Public DictItemMaxfld(80) As Integer
+    Public DictItemMaxfld(ItemMaxno) As Integer
     Public shoptext, shoptel, shopadd1, shopadd2, shopadd3 As String
     ''' <summary>
     ''' dbPath1 is used as a plain prefix for errlog.txt, restore.txt and the Access files, with no

@@ -62,7 +62,7 @@ Partial Public Class InvoiceEntryForm
                     Else
                         ' Only the first 10 characters of the item text are used as the code; an
                         ' item shorter than 10 characters makes Substring throw.
-                        selstring = CStr(ComboBox(texti).Items(CInt(ComboBox(texti).SelectedIndex)))
+                        selstring = CStr(ComboBox(texti).Items(ComboBox(texti).SelectedIndex))
                         selstring = selstring.Substring(0, 10)
                         textleave = False
                         textbox(texti).Text = Trim(selstring) '資料庫 salno
@@ -99,7 +99,7 @@ Partial Public Class InvoiceEntryForm
                             Exit Sub
                         End If
                     Else
-                        selstring = CStr(ComboBox(texti).Items(CInt(ComboBox(texti).SelectedIndex)))
+                        selstring = CStr(ComboBox(texti).Items(ComboBox(texti).SelectedIndex))
                         selstring = selstring.Substring(0, 10)
                         textleave = False
                         textbox(texti).Text = Trim(selstring) '資料庫 staffno
@@ -134,7 +134,7 @@ Partial Public Class InvoiceEntryForm
                             Exit Sub
                         End If
                     Else
-                        selstring = CStr(ComboBox(texti).Items(CInt(ComboBox(texti).SelectedIndex)))
+                        selstring = CStr(ComboBox(texti).Items(ComboBox(texti).SelectedIndex))
                         selstring = selstring.Substring(0, 10)
                         textleave = False
                         textbox(texti).Text = Trim(selstring) '資料庫 staffno
@@ -167,7 +167,7 @@ Partial Public Class InvoiceEntryForm
                             Exit Sub
                         End If
                     Else
-                        selstring = CStr(ComboBox(texti).Items(CInt(ComboBox(texti).SelectedIndex)))
+                        selstring = CStr(ComboBox(texti).Items(ComboBox(texti).SelectedIndex))
                         selstring = selstring.Substring(0, 10)
                         textleave = False
                         textbox(texti).Text = Trim(selstring) '資料庫 staffno
@@ -200,7 +200,7 @@ Partial Public Class InvoiceEntryForm
                             Exit Sub
                         End If
                     Else
-                        selstring = CStr(ComboBox(texti).Items(CInt(ComboBox(texti).SelectedIndex)))
+                        selstring = CStr(ComboBox(texti).Items(ComboBox(texti).SelectedIndex))
                         selstring = selstring.Substring(0, 10)
                         textleave = False
                         textbox(texti).Text = Trim(selstring) '資料庫 staffno

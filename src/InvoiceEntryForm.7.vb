@@ -187,14 +187,14 @@ errhandle:
 				Label9a.Text = "現金找續 : " & textbox(12).Text
 			End If
 			remaindamt2 = remaindamt2 + remaindamt
-			remaindamt2 = Int(remaindamt2 * 10 + 0.5) / 10
+			remaindamt2 = Int(remaindamt2 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 		ElseIf textbox(13).Text = defaultpaycash Then
 			textbox(15).Text = Format(remaindamt, "#,###,##0.00")
 			If disp_cashexchange Then
 				Label9a.Text = "現金找續 : " & textbox(15).Text
 			End If
 			remaindamt2 = remaindamt2 + remaindamt
-			remaindamt2 = Int(remaindamt2 * 10 + 0.5) / 10
+			remaindamt2 = Int(remaindamt2 * _amountDecimalFactor + 0.5) / _amountDecimalFactor
 		End If
 
 		textbox(6).Text = Format(remaindamt1, "#,###,##0.00")

@@ -336,7 +336,7 @@ On_Err1:
                 type3 = DictItem(tableno1).DfldType1(tableno1FldNo(tableno3_fldno))
                 Select Case type3
                     Case "n", "i"
-                        seldt3.Rows(0).Item(tableno1FldNo(tableno3_fldno)) = CType(0, Integer)
+                        seldt3.Rows(0).Item(tableno1FldNo(tableno3_fldno)) = 0
                     Case Else
                         seldt3.Rows(0).Item(tableno1FldNo(tableno3_fldno)) = DBNull.Value
                 End Select
@@ -369,7 +369,7 @@ On_Err2:
         If Err.Number = 75 Or Err.Number = 52 Then
             trynumber3 = 0
             writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textboxes(0).Text & "-save-")
-            If MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textboxes(0).Text & "-" & vbCrLf & "檔案更新中,請稍候!!!", 32 Or MsgBoxStyle.RetryCancel) = MsgBoxResult.Cancel Then
+            If MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textboxes(0).Text & "-" & vbCrLf & "檔案更新中,請稍候!!!", MsgBoxStyle.Question Or MsgBoxStyle.RetryCancel) = MsgBoxResult.Cancel Then
                 Resume Save_End
             End If
             Resume

@@ -181,7 +181,7 @@ Partial Public Class PurchaseForm
                 seldt1.Clear()
                 ' Reloaded on every focus so the list shows current purchases. Descending purch_no
                 ' puts the newest first.
-                selsqlstr1 = "SELECT * FROM purchd1 where shop = '" + CStr(shopno).Replace("\", "\\").Replace("'", "''") + "' order by shop, purch_no desc "
+                selsqlstr1 = "SELECT * FROM purchd1 where shop = '" + shopno.Replace("\", "\\").Replace("'", "''") + "' order by shop, purch_no desc "
                 opensqldbase(selsqlstr1, seldt1, seldbopenrst1) ' ref pit
                 selmaxrow1 = seldt1.Rows.Count - 1
                 ' The first item is a column header aligned to the fixed widths below: 10, 10, 10,

@@ -375,7 +375,7 @@ errhandle:
         Next
         totamt = Int((totamt * _amountDecimalFactor) + 0.5) / _amountDecimalFactor   'round
         ' Always shown with two decimals, whatever the rounding step is.
-        Me.textbox(3).Text = Format(CDbl(totamt), "#,###,##0.00") 'amt
+        Me.textbox(3).Text = Format(totamt, "#,###,##0.00") 'amt
         Exit Sub
 errhandle:
         Beep()

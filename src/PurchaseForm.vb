@@ -66,7 +66,7 @@ Partial Public Class PurchaseForm
         If myGridTable.Rows.Count <= 0 Then
             Beep()
             Beep()
-            MsgBox("沒有產品不能儲存", 64)
+            MsgBox("沒有產品不能儲存", MsgBoxStyle.Information)
             DataGrid1.Focus()
             GoTo Errorhandle2
         End If
@@ -317,7 +317,7 @@ ErrorHandler:
             resum_count = 0
             writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-save-")
 
-            MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-" & vbLf & "檔案更新中,請稍候!!!", 16)
+            MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-" & vbLf & "檔案更新中,請稍候!!!", MsgBoxStyle.Critical)
             Resume
         End If
         writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-save-")

@@ -440,7 +440,7 @@ err1:
         If Err.Number = 75 Or Err.Number = 52 Then
             datactrl = 0
             writeerrlog(Me.Name, CStr(Err.Number) & " " & ErrorToString(Err.Number) & textbox(0).Text & "-save-")
-            MsgBox(CStr(Err.Number) & " " & ErrorToString(Err.Number) & textbox(0).Text & "-" & vbLf & "檔案更新中,請稍候!!!", 16)
+            MsgBox(CStr(Err.Number) & " " & ErrorToString(Err.Number) & textbox(0).Text & "-" & vbLf & "檔案更新中,請稍候!!!", MsgBoxStyle.Critical)
             Resume
         End If
         writeerrlog(Me.Name, CStr(Err.Number) & " " & ErrorToString(Err.Number) & textbox(0).Text & "-save-")
@@ -603,7 +603,7 @@ err1:
             testPgmLogic = testPgmLogic & "textbox_keypress-" & texti & " | "
         End If
         ' Enter arms the lookup, which runs on the following TextChanged or LostFocus.
-        If Keyascii = CLng(Keys.Enter) Then
+        If Keyascii = Keys.Enter Then
             textleave = True
         End If
     End Sub
@@ -759,7 +759,7 @@ err1:
             testPgmLogic = testPgmLogic & "combobox_keypressn-" & texti & " | "
         End If
 
-        If Keyascii = CLng(Keys.Enter) Then
+        If Keyascii = Keys.Enter Then
 
             ChoiceKey = True
 

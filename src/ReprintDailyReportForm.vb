@@ -113,9 +113,8 @@ Public Class ReprintDailyReportForm
         Dim msgstr As String
         msgstr = "是否要重印 " + textbox(0).Text + " 日結 ? "
 
-        ' Style 260 is Yes/No (4) with the second button as default (256), so Enter alone answers
-        ' No.
-        Dim ans As MsgBoxResult = MsgBox(msgstr, 260, "日結")
+        ' Yes/No with the second button as default, so Enter alone answers No.
+        Dim ans As MsgBoxResult = MsgBox(msgstr, MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, "日結")
         If ans = MsgBoxResult.Yes Then
             ' Both buttons stay disabled while the report is built so it cannot be started twice.
             ' Every exit path below re-enables them.
@@ -180,7 +179,7 @@ Public Class ReprintDailyReportForm
         opensqldbase(tmpstr, inprecs, shoprec)
         ' Style 48 is the exclamation icon.
         If shoprec = 0 Then
-            MsgBox("沒有資料記錄, 請再選擇 !!", 48)
+            MsgBox("沒有資料記錄, 請再選擇 !!", MsgBoxStyle.Exclamation)
         Else
             Dim dbmax As Integer
 
@@ -382,7 +381,7 @@ errhand:
         If Err.Number = 75 Or Err.Number = 52 Then
             errcnt = 0
             writeerrlog(Me.Name, CStr(Err.Number) + " " + ErrorToString(Err.Number))
-            MsgBox(CStr(Err.Number) + " " + ErrorToString(Err.Number) + vbLf + "檔案更新中,請稍候!!!", 16)
+            MsgBox(CStr(Err.Number) + " " + ErrorToString(Err.Number) + vbLf + "檔案更新中,請稍候!!!", MsgBoxStyle.Critical)
             Resume
         End If
         writeerrlog(Me.Name, CStr(Err.Number) + " " + ErrorToString(Err.Number))
@@ -452,7 +451,7 @@ errhand:
         For i = 1 To linemax
             ' The line index is offset by whole pages. Page 2 reads prline(1000..1998) when
             ' linemax is 999.
-            prstr = prline(i + (pageno - 1) * CInt(linemax))
+            prstr = prline(i + (pageno - 1) * linemax)
             ' i starts at 1, so the first line sits one line height below the top margin.
             ypos = topmargin + (i * prtfontH.GetHeight(ev.Graphics))
             ev.Graphics.DrawString(prstr, prtfontH, System.Drawing.Brushes.Black, leftmargin, ypos, prtformat)

@@ -315,11 +315,11 @@ Public Class UserDataForm
                         If textbox(i).Text <> "" Then
                             savedt.Rows(0)(tableno1FldNo(i)) = textbox(i).Text
                         Else
-                            savedt.Rows(0)(tableno1FldNo(i)) = CType(0, Integer)
+                            savedt.Rows(0)(tableno1FldNo(i)) = 0
                         End If
                     Case "d"
                         If textbox(i).Text <> "" Then
-                            savedt.Rows(0)(tableno1FldNo(i)) = CType(textbox(i).Text, String)
+                            savedt.Rows(0)(tableno1FldNo(i)) = textbox(i).Text
                         Else
                             savedt.Rows(0)(tableno1FldNo(i)) = ""
                         End If
