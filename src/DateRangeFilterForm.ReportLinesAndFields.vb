@@ -266,21 +266,21 @@ Partial Public Class DateRangeFilterForm
             textleave = True
         End If
         If texti <> 0 Then
-            GoTo hh
+            GoTo CheckField4Star
         End If
         ' 42 is the "*" key; in fields 0 and 4 it returns early, so the "*" for all skips the
         ' numeric check in field 4.
         If keyascii = 42 Then
-            GoTo gg
+            GoTo KeyAccepted
         End If
-hh:
+CheckField4Star:
         If texti <> 4 Then
-            GoTo hhh
+            GoTo CheckDateKeys
         End If
         If keyascii = 42 Then
-            GoTo gg
+            GoTo KeyAccepted
         End If
-hhh:
+CheckDateKeys:
         Select Case texti
             Case 4, 5
                 ' Fields 4 and 5 are dates, so other keys are checked here; field 5 gets no "*"
@@ -288,7 +288,7 @@ hhh:
                 checknum4(keyascii)
         End Select
         Exit Sub
-gg:
+KeyAccepted:
     End Sub
 
     Private Sub TextBox_Validating(ByRef texterr As Boolean)

@@ -322,7 +322,7 @@ Public Class RemarkForm
         Dim savetext As String
         Dim recexist As Integer = 0
         Dim saveflag As Integer = 1
-        Dim datactrl As Integer
+        Dim errcount As Integer
         Dim opensqlstrA As String
 
         ' With debugon, errors are raised normally instead of going to err1.
@@ -432,13 +432,13 @@ err1:
         ' The first error is retried once silently after 200 ms. For error numbers 75 and 52 the
         ' counter is reset, so they are retried without limit, with a message every second
         ' failure. Any other error is logged and its statement skipped.
-        datactrl = datactrl + 1
+        errcount = errcount + 1
         Sleep(200)
-        If datactrl <= 1 Then
+        If errcount <= 1 Then
             Resume
         End If
         If Err.Number = 75 Or Err.Number = 52 Then
-            datactrl = 0
+            errcount = 0
             writeerrlog(Me.Name, CStr(Err.Number) & " " & ErrorToString(Err.Number) & textbox(0).Text & "-save-")
             MsgBox(CStr(Err.Number) & " " & ErrorToString(Err.Number) & textbox(0).Text & "-" & vbLf & "檔案更新中,請稍候!!!", MsgBoxStyle.Critical)
             Resume
@@ -460,7 +460,7 @@ err1:
 
         Dim rowsaffected As Integer = 0
         ' Kept because new_rec below clears textbox(0) before the status message is built.
-        Dim n As String = textbox(0).Text
+        Dim delcode As String = textbox(0).Text
         Dim myconn1 As New MySqlConnection(connstring)
         Dim mysqlstr1 As String = "delete from remark1 where" & " remark1_code = @code "
 
@@ -470,8 +470,8 @@ err1:
             cmd.Connection.Open()
             rowsaffected = cmd.ExecuteNonQuery
         Catch ex As Exception
-            writeerrlog(Me.Name, ex.Message & " " & n & "-del-")
-            MsgBox(ex.Message & " " & n & "-")
+            writeerrlog(Me.Name, ex.Message & " " & delcode & "-del-")
+            MsgBox(ex.Message & " " & delcode & "-")
             Exit Sub
         Finally
             myconn1.Close()
@@ -490,7 +490,7 @@ err1:
             opensqldbase(selsqlstr1, seldt1, seldbopenrst1)
             selmaxrow1 = seldt1.Rows.Count - 1
 
-            status.Text = "備註編號: " & n & " 已經刪除"
+            status.Text = "備註編號: " & delcode & " 已經刪除"
 
 
         End If

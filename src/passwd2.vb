@@ -112,33 +112,33 @@ Public Class passwd2
     End Sub
 
     Private Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
-        Dim z4 As Integer
+        Dim ifound As Integer
         Dim str1 As String
 
         If TextBox1.Text = "" Then
             Exit Sub
         End If
         str1 = TextBox1.Text
-        z4 = str1.IndexOf("]")
-        If z4 > 0 Then
-            TextBox1.Text = str1.Substring(0, z4)
-            TextBox2.Text = str1.Substring(z4 + 1)
+        ifound = str1.IndexOf("]")
+        If ifound > 0 Then
+            TextBox1.Text = str1.Substring(0, ifound)
+            TextBox2.Text = str1.Substring(ifound + 1)
         Else
             TextBox1.Text = str1
         End If
 
     End Sub
     Private Sub TextBox2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox2.TextChanged
-        Dim z4 As Integer
+        Dim ifound As Integer
         Dim str1 As String
 
         If TextBox2.Text = "" Then
             Exit Sub
         End If
         str1 = TextBox2.Text
-        z4 = str1.IndexOf("]")
-        If z4 > 0 Then
-            TextBox2.Text = str1.Substring(0, z4)
+        ifound = str1.IndexOf("]")
+        If ifound > 0 Then
+            TextBox2.Text = str1.Substring(0, ifound)
         End If
     End Sub
 

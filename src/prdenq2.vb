@@ -65,8 +65,8 @@ Partial Public Class prdenq2
         Dim recs As Integer
         Dim seltable1 As DataTable
         Dim dr As DataRow
-        Dim boo1, trimstr1 As String
-        Dim boo2 As Boolean
+        Dim fieldtext, pattern As String
+        Dim matched As Boolean
         Dim ser As Integer
         Me.Cursor = Cursors.WaitCursor
         ' This DataTable is a form field reused across searches; clearing it keeps old rows out of
@@ -178,61 +178,61 @@ Partial Public Class prdenq2
             ' Both the pattern and each field are upper-cased, so matching ignores letter case;
             ' "abc" matches "XABC1". Spaces around the typed text are not trimmed here and stay
             ' part of the pattern.
-            trimstr1 = StrConv(TextBox0.Text, VbStrConv.Uppercase)
+            pattern = StrConv(TextBox0.Text, VbStrConv.Uppercase)
             ' ser starts at -1 and is raised before use, so the first match gets row number 1 and
             ' the third gets 3.
             ser = -1
             For recs = 0 To selmaxrow1
-                boo2 = False
+                matched = False
                 ' Columns are read by their position in the product table as returned by SELECT *:
                 ' 0, 3, 4, 6, 22 and 23. Reordering that table's columns changes which fields are
                 ' searched and shown.
                 If IsDBNull(seldt1.Rows(recs).Item(0)) = False Then
-                    boo1 = seldt1.Rows(recs).Item(0)
-                    boo1 = StrConv(boo1, VbStrConv.Uppercase)
+                    fieldtext = seldt1.Rows(recs).Item(0)
+                    fieldtext = StrConv(fieldtext, VbStrConv.Uppercase)
                     ' A row matches when any searched field contains the pattern anywhere; IndexOf
                     ' gives -1 when it is absent.
-                    If boo1.IndexOf(trimstr1) >= 0 Then
-                        boo2 = True
+                    If fieldtext.IndexOf(pattern) >= 0 Then
+                        matched = True
                     End If
                 End If
                 If IsDBNull(seldt1.Rows(recs).Item(3)) = False Then
-                    boo1 = seldt1.Rows(recs).Item(3)
-                    boo1 = StrConv(boo1, VbStrConv.Uppercase)
-                    If boo1.IndexOf(trimstr1) >= 0 Then
-                        boo2 = True
+                    fieldtext = seldt1.Rows(recs).Item(3)
+                    fieldtext = StrConv(fieldtext, VbStrConv.Uppercase)
+                    If fieldtext.IndexOf(pattern) >= 0 Then
+                        matched = True
                     End If
                 End If
                 If IsDBNull(seldt1.Rows(recs).Item(4)) = False Then
-                    boo1 = seldt1.Rows(recs).Item(4)
-                    boo1 = StrConv(boo1, VbStrConv.Uppercase)
-                    If boo1.IndexOf(trimstr1) >= 0 Then
-                        boo2 = True
+                    fieldtext = seldt1.Rows(recs).Item(4)
+                    fieldtext = StrConv(fieldtext, VbStrConv.Uppercase)
+                    If fieldtext.IndexOf(pattern) >= 0 Then
+                        matched = True
                     End If
                 End If
                 If IsDBNull(seldt1.Rows(recs).Item(6)) = False Then
-                    boo1 = seldt1.Rows(recs).Item(6)
-                    boo1 = StrConv(boo1, VbStrConv.Uppercase)
-                    If boo1.IndexOf(trimstr1) >= 0 Then
-                        boo2 = True
+                    fieldtext = seldt1.Rows(recs).Item(6)
+                    fieldtext = StrConv(fieldtext, VbStrConv.Uppercase)
+                    If fieldtext.IndexOf(pattern) >= 0 Then
+                        matched = True
                     End If
                 End If
                 If IsDBNull(seldt1.Rows(recs).Item(22)) = False Then
-                    boo1 = seldt1.Rows(recs).Item(22)
-                    boo1 = StrConv(boo1, VbStrConv.Uppercase)
-                    If boo1.IndexOf(trimstr1) >= 0 Then
-                        boo2 = True
+                    fieldtext = seldt1.Rows(recs).Item(22)
+                    fieldtext = StrConv(fieldtext, VbStrConv.Uppercase)
+                    If fieldtext.IndexOf(pattern) >= 0 Then
+                        matched = True
                     End If
                 End If
                 If IsDBNull(seldt1.Rows(recs).Item(23)) = False Then
-                    boo1 = seldt1.Rows(recs).Item(23)
-                    boo1 = StrConv(boo1, VbStrConv.Uppercase)
-                    If boo1.IndexOf(trimstr1) >= 0 Then
-                        boo2 = True
+                    fieldtext = seldt1.Rows(recs).Item(23)
+                    fieldtext = StrConv(fieldtext, VbStrConv.Uppercase)
+                    If fieldtext.IndexOf(pattern) >= 0 Then
+                        matched = True
                     End If
                 End If
 
-                If boo2 Then
+                If matched Then
                     ser = ser + 1
                     dr = seltable1.NewRow()
                     dr(0) = ser + 1 '行

@@ -259,7 +259,7 @@ L1:     writeerrlog(Me.Name, Err.Number & " " & Err.Description & " " & textbox(
         Dim deladpt1, deladpt2, deladpt3, deladpt4, deladpt5 As MySqlDataAdapter
         Dim delconn1, delconn2, delconn3, delconn4, delconn5 As MySqlConnection
         Dim sqlstr2, sqlstr3, sqlstr4, sqlstr5 As String
-        Dim updrstr As String = textbox(0).Text
+        Dim delcode As String = textbox(0).Text
 
         status.Text = ""
         Try
@@ -305,8 +305,8 @@ L1:     writeerrlog(Me.Name, Err.Number & " " & Err.Description & " " & textbox(
             updcnt5 = delcmd5.ExecuteNonQuery()
             delconn5.Close()
         Catch ex As MySqlException
-            writeerrlog(Me.Name, ex.Message & " " & updrstr & "-delete-")
-            MsgBox(ex.Message & " " & updrstr)
+            writeerrlog(Me.Name, ex.Message & " " & delcode & "-delete-")
+            MsgBox(ex.Message & " " & delcode)
             Exit Sub
         Finally
             For Each delconn As MySqlConnection In {delconn1, delconn2, delconn3, delconn4, delconn5}
@@ -328,7 +328,7 @@ L1:     writeerrlog(Me.Name, Err.Number & " " & Err.Description & " " & textbox(
         If updcnt1 > 0 Then
             opensqldbase(selsqlstr1, seldt1, seldbopenrst1)
             selmaxrow1 = seldt1.Rows.Count - 1
-            status.Text = "產品編號: " & updrstr & " 已經刪除"
+            status.Text = "產品編號: " & delcode & " 已經刪除"
         End If
     End Sub
 
