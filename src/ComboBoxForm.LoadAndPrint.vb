@@ -328,8 +328,8 @@ Partial Public Class ComboBoxForm
         End If
         If textbox(4).Text <> "*" Then
             sqlstr1 = sqlstr1 & " and "
-            sqlstr1 = sqlstr1 & " inv_date >= '" & bkinvdate.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'" &
-                                " and inv_date <= '" & akinvdate.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' "
+            sqlstr1 = sqlstr1 & " inv_date >= '" & FormatSqlDate(bkinvdate) & "'" &
+                                " and inv_date <= '" & FormatSqlDate(akinvdate) & "' "
         End If
 
         If bkcategory <> "*" Then
@@ -341,7 +341,7 @@ Partial Public Class ComboBoxForm
         ' The fixed filter always applies: this shop, dates before todate1 and the one transaction
         ' type. Every optional condition above starts with " and " so it can follow this where
         ' clause.
-        sqlstr1 = " where shop = '" & shopno & "'" & " and inv_date < '" & todate1.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and trn_type = '" & "600201" & "' " & sqlstr1
+        sqlstr1 = " where shop = '" & shopno & "'" & " and inv_date < '" & FormatSqlDate(todate1) & "' and trn_type = '" & "600201" & "' " & sqlstr1
         sqlstr1 = "SELECT * FROM inv_his " & sqlstr1 & " order by inv_date, shop, inv_no, row_seq "
         Call opensqldbase(sqlstr1, ReportTable, dbopenrst1)      '開啟 SQL databases Function , 是共用Public Function
         ' dbopenrst1 = 0 is taken as no matching rows.

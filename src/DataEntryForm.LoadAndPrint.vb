@@ -265,7 +265,7 @@ Partial Public Class DataEntryForm
             If Not (textbox(4).Text = "*") Then
                 _sqlText = _sqlText & " and "
                 ' The dates are turned into year-first text before going into the SQL.
-                _sqlText = _sqlText & " inv_date >= '" & inv_date1.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' and inv_date <= '" & inv_date2.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' "
+                _sqlText = _sqlText & " inv_date >= '" & date1.FormatSqlDate(inv_date1) & "' and inv_date <= '" & date1.FormatSqlDate(inv_date2) & "' "
             End If
             If Not (category1 = "*") Then
                 _sqlText = _sqlText & " and "
@@ -274,7 +274,7 @@ Partial Public Class DataEntryForm
             ' Each optional filter above starts with " and ", so it can follow this fixed clause.
             ' Rows are limited to this shop, to trn_type 600201 and to dates strictly before
             ' todate1.
-            _sqlText = " where shop = '" & shopno & "' and inv_date < '" & todate1.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' and trn_type = '600201' " & _sqlText
+            _sqlText = " where shop = '" & shopno & "' and inv_date < '" & date1.FormatSqlDate(todate1) & "' and trn_type = '600201' " & _sqlText
             If selqty = True Then
                 ' Rows are grouped per product and ranked by total quantity or by total amount,
                 ' highest first.

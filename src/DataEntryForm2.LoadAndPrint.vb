@@ -200,12 +200,12 @@ Partial Public Class DataEntryForm2
             sqlstr1 = sqlstr1 & " and prd_brand >= '" & MySqlHelper.EscapeString(bkbrand) & "' and prd_brand <= '" & MySqlHelper.EscapeString(abrand) & "' "
         End If
         If textbox(4).Text <> "*" Then
-            sqlstr1 = sqlstr1 & " and inv_date >= '" & bkinvdate.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and inv_date <= '" & akinvdate.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' "
+            sqlstr1 = sqlstr1 & " and inv_date >= '" & FormatSqlDate(bkinvdate) & "' and inv_date <= '" & FormatSqlDate(akinvdate) & "' "
         End If
         If bkcategory <> "*" Then
             sqlstr1 = sqlstr1 & " and prd_category >= '" & MySqlHelper.EscapeString(bkcategory) & "' and prd_category <= '" & MySqlHelper.EscapeString(akcategory) & "' "
         End If
-        sqlstr1 = " where shop = '" & shopno & "' and inv_date < '" & todate1.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and trn_type = '600201' " & sqlstr1
+        sqlstr1 = " where shop = '" & shopno & "' and inv_date < '" & FormatSqlDate(todate1) & "' and trn_type = '600201' " & sqlstr1
         sqlstr1 = "SELECT * FROM inv_his " & sqlstr1 & " order by inv_date, shop, inv_no, row_seq "
         Call opensqldbase(sqlstr1, _reportTable, dbopenrst1)
         If dbopenrst1 = 0 Then

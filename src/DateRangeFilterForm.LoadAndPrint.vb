@@ -341,7 +341,7 @@ Partial Public Class DateRangeFilterForm
 
         If textbox(4).Text <> "*" Then
             sqlstr1 = sqlstr1 + " and "
-            sqlstr1 = sqlstr1 & " inv_date >= '" & st_date.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' and inv_date <= '" & ed_date.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' "
+            sqlstr1 = sqlstr1 & " inv_date >= '" & date1.FormatSqlDate(st_date) & "' and inv_date <= '" & date1.FormatSqlDate(ed_date) & "' "
         End If
 
 
@@ -353,7 +353,7 @@ Partial Public Class DateRangeFilterForm
         ' The optional filters above each start with " and ", so they must come after this base
         ' clause. Rows are limited to the current shop, to inv_date before todate1 and to trn_type
         ' '600201', whatever the user picks.
-        sqlstr1 = " where shop = '" & shopno & "' and inv_date < '" & todate1.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "' and trn_type = '600201' " & sqlstr1
+        sqlstr1 = " where shop = '" & shopno & "' and inv_date < '" & date1.FormatSqlDate(todate1) & "' and trn_type = '600201' " & sqlstr1
         sqlstr1 = "SELECT * FROM inv_his " & sqlstr1 & " order by inv_date, shop, inv_no, row_seq "
 
 

@@ -23,6 +23,12 @@ e:
 e:
         Formatdate2 = datenull
     End Function
+    ''' <summary>
+    ''' The date as year-first text for an SQL literal, whatever the machine's culture.
+    ''' </summary>
+    Public Function FormatSqlDate(ByVal Inputdate As Date) As String
+        FormatSqlDate = Inputdate.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
+    End Function
     Public Function FormatTime2(ByVal InputTime As Date) As String
         On Error GoTo e
         FormatTime2 = Format(InputTime, "HH:mm:ss")
