@@ -400,11 +400,7 @@ Partial Public Class ComboBoxForm
             End
         End If
 exitsub1:
-        If toexcel = True AndAlso xlObj IsNot Nothing Then
-            xlObj.DisplayAlerts = False
-            xlObj.quit()
-            xlObj = Nothing
-        End If
+        If toexcel = True Then QuitExcel(xlObj)
         Me.Cursor = Cursors.Default
         Exit Sub
 errprocess:

@@ -334,11 +334,7 @@ Partial Public Class DataEntryForm
             End If
         End If
 Lab1:
-        If toexcel = True AndAlso xlObj IsNot Nothing Then
-            xlObj.DisplayAlerts = False
-            xlObj.quit()
-            xlObj = Nothing
-        End If
+        If toexcel = True Then QuitExcel(xlObj)
         Me.Cursor = System.Windows.Forms.Cursors.Default
         Exit Sub
 ' The first error is retried once after a beep and a pause. j starts at 0, so the first error

@@ -407,11 +407,7 @@ Partial Public Class DateRangeFilterForm
 
 exit1:
         Me.Cursor = Cursors.Default
-        If toexcel = True AndAlso xlObj IsNot Nothing Then
-            xlObj.DisplayAlerts = False
-            xlObj.quit()
-            xlObj = Nothing
-        End If
+        If toexcel = True Then QuitExcel(xlObj)
 
         Exit Sub
 

@@ -73,4 +73,15 @@ Module ProgramRoutines
         Next
     End Sub
 
+    ''' <summary>
+    ''' Quits the spreadsheet application a report started, without asking to save, and empties
+    ''' xlObj; a report leaving early calls it. Nothing happens when none was started.
+    ''' </summary>
+    Public Sub QuitExcel(ByRef xlObj As Object)
+        If xlObj IsNot Nothing Then
+            xlObj.DisplayAlerts = False
+            xlObj.quit()
+            xlObj = Nothing
+        End If
+    End Sub
 End Module
