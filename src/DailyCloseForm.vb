@@ -536,12 +536,9 @@ Public Class DailyCloseForm
         Next
 
         selstring1 = "SELECT * FROM invd1 where shop = '" & shopno & "' order by inv_no "
-        ' This one save writes both the dates set above and the rows deleted while posting. It
-        ' runs only when posting.
         If posting = True Then
+            ' This one save writes both the dates set above and the rows deleted while posting.
             Call savesqldbase(selstring1, datatable1, save1)
-        End If
-        If posting = True Then
             dbTable94.Clear()
             Dim selstring94 As String
             selstring94 = "SELECT * FROM post_todate where shop = '" & shopno & "' and post_date = '' order by post_date desc"
