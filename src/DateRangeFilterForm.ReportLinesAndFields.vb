@@ -61,11 +61,7 @@ Partial Public Class DateRangeFilterForm
         Else
             TMPLINE2 = ""
         End If
-        ' While exporting, the size is not padded, so the cell holds the raw text; the printed
-        ' line always carries it padded to 20.
-        If Not toexcel Then
-            TMPLINE2 = print1.FormatString(TMPLINE2, "L20")
-        End If
+        ' The cell holds the raw size; the printed line carries it padded to 20.
         TMPLINE1 = TMPLINE1 & Delimiter1 & print1.FormatString(TMPLINE2, "L20")
         If toexcel Then
             xlObj.workbooks(1).worksheets(1).cells(_excelRowIndex, 5).value = TMPLINE2
