@@ -83,9 +83,9 @@ Partial Public Class InvoiceEntryForm
         storedDeposit = "N"
         Dim storedCompleted As String = "N"
         If dbopenrst > 0 Then
-            ' storedDeposit and storedCompleted keep columns 26 (deposit) and 29 (deposit_completed) of the
-            ' header as stored before this save, defaulting to "N"; they decide the deposit skip
-            ' further down.
+            ' storedDeposit and storedCompleted keep columns 26 (deposit) and 29 (deposit_completed)
+            ' of the header as stored before this save, defaulting to "N"; they decide the deposit
+            ' skip further down.
             If Not IsDBNull(masterfile.Rows(0).Item(26)) Then
                 storedDeposit = masterfile.Rows(0).Item(26)
             End If

@@ -177,7 +177,6 @@ Public Class ReprintDailyReportForm
         Dim tmpstr As String
         tmpstr = "SELECT * FROM his_invamt where shop = '" + shopno + "' and inv_date = '" + CStr(tempdate) + "' order by shop, inv_date, payment_code"
         opensqldbase(tmpstr, inprecs, shoprec)
-        ' Style 48 is the exclamation icon.
         If shoprec = 0 Then
             MsgBox("沒有資料記錄, 請再選擇 !!", MsgBoxStyle.Exclamation)
         Else

@@ -76,10 +76,8 @@ e:
                 End If
             End If
             If CInt(mm) = 2 Then
-                Dim s As Double
-                ' For example, "250230" becomes 2025, and 2025 Mod 4 is 1, so day 30 is cut to 28.
-                s = (CInt(t) Mod 4)
-                If s <> 0 OrElse Not Date.IsLeapYear(CInt(t)) Then
+                ' For example, "250230" becomes 2025, not a leap year, so day 30 is cut to 28.
+                If Not Date.IsLeapYear(CInt(t)) Then
                     If CInt(ma) > 28 Then ma = "28"
                 Else
                     If CInt(ma) > 29 Then ma = "29"
