@@ -2496,7 +2496,7 @@ Module Init1
                 sDataType = "varchar(" & DfldType2(Fldno) & ")"
             ElseIf fg = "d" Then
                 sDataType = "datetime"
-            ElseIf fg = "n" Then
+            ElseIf fg = "n" Or fg = "ne" Then
                 sDataType = "double"
             ElseIf fg = "i" Then
                 sDataType = "int(" & DfldType2(Fldno) & ")"

@@ -16,6 +16,12 @@ Public Class StartTests
         Assert.Equal(2, mainmenu)
         Assert.True(dbPath1.EndsWith("/"))
         Assert.Equal(Path.GetFullPath(dbPath1), Path.GetFullPath(CurDir() & "/"))
+        ' The ledger tables of the "sac" key get their amount columns and the fields after them.
+        SysKey = "sac"
+        Ui.Run(Sub() dictmain())
+        SysKey = "pos"
+        Assert.Equal(1, Sql("SHOW COLUMNS FROM GLTRN LIKE 'Remark'").Rows.Count)
+        Assert.Equal(1, Sql("SHOW COLUMNS FROM ACBAL LIKE 'C_Bal'").Rows.Count)
     End Sub
 End Class
 
