@@ -275,7 +275,7 @@ Partial Public Class InvoiceEntryForm
 
         sqlstring = "SELECT * FROM invd1 where shop = '" & shopno & "' and inv_no = '" & MySqlHelper.EscapeString(textbox(0).Text) & "' order by shop, inv_no "
         ' The header is written before the lines, and mastermsg is checked only at the end; a
-        ' failed header save does not stop the steps below.
+        ' failed header save raises an error, and checkerror stops the save.
         savesqldbase(sqlstring, masterfile, mastermsg)
         If newflag = True Then
             ' For a new invoice seldt1 is reread so selmaxrow1 includes the header just saved.
@@ -596,7 +596,7 @@ checkerror:
             Resume
         End If
         ' Errors 75 and 52 reset the count, log, show a message and retry with no limit. Any other
-        ' error is logged and the save carries on with the next statement.
+        ' error is logged and shown, and the save stops.
         If Err.Number = 75 Or Err.Number = 52 Then
             errcount = 0
             Call writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-save-")
@@ -605,7 +605,7 @@ checkerror:
         Else
             Call writeerrlog(Me.Name, Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-save-")
             MsgBox(Err.Number & " " & ErrorToString(Err.Number) & textbox(0).Text & "-")
-            Resume Next
+            Resume bye
         End If
 
     End Sub

@@ -101,6 +101,18 @@ Public Class InvoiceTests
         ' The next sale starts.
         Assert.Equal("NEW", Ui.Get(Function() f.TextBox0.Text))
         Assert.Empty(Messages)
+        ' A counter set back, as by a second till that read it before this one saved, gives the
+        ' stored number again: the header save fails, the error is shown and the save stops, so
+        ' the stored sale keeps its lines and the stock is not moved.
+        Sql("UPDATE ctrl_invno SET invno = '" & FirstInvoice & "'")
+        Ui.Activate(f)
+        ' The cashier tabs from the invoice number into the grid, as the screen does after a save.
+        Ui.Run(Sub() f.TextBox0.Focus())
+        Send("{Tab}")
+        Sale({"P003"}, "10")
+        Assert.Contains(Messages, Function(m) m.EndsWith(FirstInvoice & "-"))
+        Assert.Equal({"P001", "P002"}, Rows("SELECT prd_code FROM invd2 ORDER BY row_seq"))
+        Assert.Equal({"P003 20"}, Rows("SELECT prd_code, qty FROM stock_qty WHERE prd_code = 'P003'"))
     End Sub
 
     <Fact>
